@@ -1,0 +1,61 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SerialPort1 As System.IO.Ports.SerialPort
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SetupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SerialPortToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConfigureToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProtocolToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TCPToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NetworkToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConfigureToolStripMenuItem7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents JoinToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LeaveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConnectToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DisconnectToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SendFIleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TextFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BinaryFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ModeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EnterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExitToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClearScreenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConfigureToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ApplicationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConnectionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProtocolToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PortToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReceiveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SendToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UpdateFrimwareToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents VerifyToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UpdateToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ApplicationsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SmartMeterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TFTPClientToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConfigureToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GetToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WebServerToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConfigureToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StartToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StopToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RemoteDeviceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConnectToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DisconnectToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DebugToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LocalEchoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+
+End Class
