@@ -4,10 +4,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 #Region " Constructors and Destructor "
 
-    ''' <summary>
-    ''' Milliseconds since system start, as Integer; used for transfer timing.
-    ''' </summary>
-    Public Declare Function GetTickCount Lib "kernel32" () As Integer
 #End Region
 
 

@@ -3,10 +3,6 @@ Imports System.IO
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Milliseconds since Windows started, as a signed 32-bit value.
-    ''' </summary>
-    Public Declare Function GetTickCount Lib "kernel32" () As Integer
 
     Private Sub ToolStripTextBox8_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToolStripTextBox8.KeyPress
 

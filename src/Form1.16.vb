@@ -7,7 +7,6 @@ Imports System.IO.Ports
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Public Declare Function GetTickCount Lib "kernel32" () As Integer
 
     Public Function runWL(ByRef port As String, ByRef m As String, ByRef dbg As String, ByRef unit As Integer, ByRef type As String) As Integer
         Dim exitcode As Integer = 0

@@ -5,10 +5,6 @@ Imports System.Text
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Milliseconds since system start; only differences between two calls are used.
-    ''' </summary>
-    Declare Function GetTickCount Lib "kernel32" () As Integer
 
     Public Sub rawServer()
         Dim rsize As Integer

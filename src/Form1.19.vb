@@ -10,8 +10,6 @@ Imports System.IO
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
-    'Function for getting the processor uptime in ms
-    Public Declare Function GetTickCount Lib "kernel32" () As Int32
 
     ''' <summary>
     ''' Every call rebuilds the Cheetah queue from empty and shifts it as one batch. txBuff must

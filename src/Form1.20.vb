@@ -6,7 +6,6 @@ Imports aardvark_net
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Declare Function GetTickCount Lib "kernel32" () As Int32
 
     Private Sub Key1ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Key1ToolStripMenuItem.Click
         Dim filetext = ""

@@ -12,10 +12,6 @@ Imports cheetah_net
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Returns milliseconds since system start as a 32-bit value.
-    ''' </summary>
-    Public Declare Function GetTickCount Lib "kernel32" () As Integer
 
     Public Delegate Sub SetTextCallback(ByVal text As String)
 

@@ -6,7 +6,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
 
-    Public Declare Function GetTickCount Lib "kernel32" () As Integer
 
 
     ''' <summary>

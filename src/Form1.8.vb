@@ -20,11 +20,6 @@ Partial Public Class Form1
 
     'set when HID device is detected
 
-    ''' <summary>
-    ''' GetTickCount counts milliseconds since Windows started and wraps around. As an Integer it
-    ''' turns negative after about 24.8 days.
-    ''' </summary>
-    Public Declare Function GetTickCount Lib "kernel32" () As Integer
 
     ''' <summary>
     ''' This can be called from any thread; other threads are marshalled to the UI thread. The text

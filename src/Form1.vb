@@ -232,18 +232,4 @@ Partial Public Class Form1
     ' for spi auto enumeration
 #End Region
 
-    ''' <summary>
-    ''' Fills the structure in place, so SYSTEM_INFO has to be a Structure whose field layout
-    ''' matches the Windows SYSTEM_INFO. Unlike GetSystemInfo, it reports the machine's own
-    ''' processor architecture even when this process runs under WOW64.
-    ''' </summary>
-    Private Declare Sub GetNativeSystemInfo Lib "kernel32" (<MarshalAs(UnmanagedType.Struct)> ByRef lpSystemInfo As SYSTEM_INFO)
-    ''' <summary>
-    ''' The tick count is milliseconds since Windows started, returned here as Int32. After
-    ''' 2,147,483,648 ms, about 24.8 days of uptime, it turns negative, and after about 49.7 days it
-    ''' wraps back to zero. Subtracting a start reading from a later one across the sign change
-    ''' overflows Int32, which VB reports as an OverflowException while integer overflow checks are
-    ''' on.
-    ''' </summary>
-    Public Declare Function GetTickCount Lib "kernel32" Alias "GetTickCount" () As Int32
 End Class

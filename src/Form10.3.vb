@@ -4,10 +4,6 @@ Imports System.Threading
 Partial Public Class Form10
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Milliseconds since system start, used for the join timing.
-    ''' </summary>
-    Public Declare Function GetTickCount Lib "kernel32" () As Integer
 
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
