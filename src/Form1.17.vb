@@ -6,6 +6,14 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
 
+    Private Sub Rx(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
+        rawServer()
+    End Sub
+
+    Private Sub Tx(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
+        sendServer()
+    End Sub
+
     Public Sub rawServer()
         Dim rsize As Integer
         Dim buff As String = ""
