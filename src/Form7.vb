@@ -1,0 +1,13 @@
+Public Class Form7
+
+    ' OK: the values go back to Form1's fields; Form1 saves them to My.Settings. Cancel (Button2)
+    ' changes nothing.
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Form1.webServerAddr = TextBox1.Text
+        Form1.webServerPort = CInt(TextBox2.Text)
+        Form1.webServerRoot = TextBox3.Text
+        Form1.webServerDefaultPage = TextBox4.Text
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+    End Sub
+
+End Class
