@@ -3,6 +3,7 @@ Imports Microsoft.Win32.SafeHandles
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Text
+Imports CalleTec.Hid
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
