@@ -184,7 +184,7 @@ Partial Public Class Form1
             BaudRateToolStripMenuItem.Items.Add(1843200)
             BaudRateToolStripMenuItem.Items.Add(2073600)
 
-            comPort = My.Settings.UARTBAUDRATE
+            baudrate = My.Settings.UARTBAUDRATE
 
             ' ToolStripComboBox4 takes the same selection as ToolStripComboBox3.
             ToolStripComboBox4.SelectedItem() = ToolStripComboBox3.SelectedItem()
