@@ -17,6 +17,7 @@ Partial Public Class Form10
             Dim reset_file As String
             Dim errcnt As Integer
             Dim pwrret As Integer
+            Dim pf(3) As Integer, expectedMAC(3) As String
 
             foldername = "BCM9WCD1EVAL1_"
             ReDim my_args_in(3)

@@ -10,10 +10,9 @@ Partial Public Class Form10
     Public prompt As String
     Public reset_timeout As Integer
     ''' <summary>
-    ''' Arrays indexed by zero-based unit number (messages print unit + 1). They must be sized
-    ''' before verifyUnit or testUnit runs.
+    ''' Arrays indexed by zero-based unit number (messages print unit + 1), four units each.
     ''' </summary>
-    Public flash_results(), mac_results(), test_results(), scrn_results() As Integer
+    Public flash_results(3), mac_results(3), test_results(3), scrn_results(3) As Integer
     Public StringToPrint As String
 
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click

@@ -1,7 +1,7 @@
 Partial Public Class Form10
     Inherits System.Windows.Forms.Form
 
-    Public stck() As Integer, stck_size As Integer, stck_index As Integer
+    Public stck(3) As Integer, stck_size As Integer, stck_index As Integer
     Public pBrand As String
     Public pFlash As String
     Public pType As String
@@ -10,7 +10,7 @@ Partial Public Class Form10
     Public bw2_finshed As Integer
     Public bw3_finshed As Integer
     Public bw4_finshed As Integer
-    Public retstrn() As String
+    Public retstrn(3) As String
 
     Public psState As Integer
 
@@ -196,8 +196,8 @@ Partial Public Class Form10
 
 
     ''' <summary>
-    ''' Runs on a worker thread. It writes only slot 0 of flash_results and retstrn, so both arrays
-    ''' must hold at least four elements before any of the four workers starts.
+    ''' Runs on a worker thread. It writes only slot 0 of flash_results and retstrn; workers 2 to 4
+    ''' write slots 1 to 3.
     ''' </summary>
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Dim args() As String

@@ -1,4 +1,5 @@
 Imports System.IO
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class Form10
     Inherits System.Windows.Forms.Form
 
@@ -80,7 +81,7 @@ Partial Public Class Form10
     Friend WithEvents BackgroundWorker4 As System.ComponentModel.BackgroundWorker
     Friend Label3, Label4, Label6, Label7, Label9 As System.Windows.Forms.Label
     Friend ShapeContainer1 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
-    Public WithEvents PrtDocument As System.Drawing.Printing.PrintDocument
+    Public WithEvents PrtDocument As New System.Drawing.Printing.PrintDocument
 
     ''' <summary>
     ''' Option flags here read 0 as on (button green) and 1 as off (button gray), which is the
@@ -93,11 +94,10 @@ Partial Public Class Form10
     Public test As Integer
     Public flash As Integer
     ''' <summary>
-    ''' Holds one flag per test station, using the same 0 = selected rule. It has no bounds here, so
-    ''' it must be allocated with at least four elements before Load runs, or the loop in Load
-    ''' fails.
+    ''' Holds one flag per test station, using the same 0 = selected rule. Four stations, indexes
+    ''' 0 to 3.
     ''' </summary>
-    Public unit() As Integer
+    Public unit(3) As Integer
     Public pCore As String
     Public sType As String
     Public mac_cvs As String
