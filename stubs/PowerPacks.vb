@@ -101,6 +101,10 @@ Namespace Global.Microsoft.VisualBasic.PowerPacks
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
+            ' Shapes keep the pixel places they have on a 96-dpi Windows screen, where the form's font
+            ' measures 6 by 13; scaled by the form's font here, they stay beside the scaled controls.
+            Dim form = TryCast(Parent, ContainerControl)
+            If form IsNot Nothing Then e.Graphics.ScaleTransform(form.CurrentAutoScaleDimensions.Width / 6, form.CurrentAutoScaleDimensions.Height / 13)
             For Each s As Shape In Shapes
                 If s.Visible Then s.Draw(e.Graphics)
             Next

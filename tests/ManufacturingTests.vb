@@ -1,0 +1,53 @@
+Imports System.IO
+
+Public Class ManufacturingTests
+
+    <Fact>
+    Public Sub ManufacturingOpensFromTheMenuAndGoWithNoUnitSaysSo()
+        Dim main = CalleTec.My.MyProject.Forms.Form1
+        Dim f = CalleTec.My.MyProject.Forms.Form10
+        ' Mono saves settings left at their defaults as empty, which Load can't read: start from the
+        ' defaults, as a new station does.
+        CalleTec.My.MySettings.Default.Reset()
+        ' Load lists the station's JTAG configurations and shows the last MAC handed out, from the
+        ' tools folder and the MAC files in the working folder.
+        Dim dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(Path.Combine(dir, "download", "Tools", "OpenOCD"))
+        File.WriteAllText(Path.Combine(dir, "mac.cvs"), "C4:7F:51:00:01:00" & vbCrLf)
+        File.WriteAllText(Path.Combine(dir, "mac_used.cvs"), "C4:7F:51:00:00:FF,00000000-00000000-00000000,43362A2" & vbCrLf)
+        Dim cwd = Environment.CurrentDirectory
+        Environment.CurrentDirectory = dir
+        Try
+            main.ManufacturingToolStripMenuItem1.PerformClick()
+            Assert.True(f.Visible)
+            Assert.Equal("C4:7F:51:00:00:FF", f.TextBox3.Text)
+            Assert.Equal("43362", f.sType)
+            Assert.Equal(Color.Yellow, f.OvalShape1.FillColor)
+            Assert.NotNull(f.PictureBox1.Image)
+
+            f.Button9.PerformClick()
+            Assert.Contains("ERROR - No test unit selected", main.TextBox1.Text)
+            Assert.Equal(Color.Green, f.Button9.BackColor)
+        Finally
+            f.Hide()
+            Environment.CurrentDirectory = cwd
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ModuleTypeSetsCoreBaudTimeoutAndWlPorts()
+        Dim f = CalleTec.My.MyProject.Forms.Form10
+        f.ComboBox9.SelectedItem = "ISM43903-R48-USI"
+        Assert.Equal({"bcm4390x", "43909B0", "43903", "9600"}, {f.pCore, f.pType, f.sType, f.pBaudRate})
+        Assert.Equal(5000, f.reset_timeout)
+        Assert.Equal("43909B0", CalleTec.My.MyProject.Forms.Form1.mtype)
+        Assert.True(f.ComboBox14.Enabled)
+
+        f.ComboBox9.SelectedItem = "ISM4343W-WBM-L151"
+        Assert.Equal({"stm32f41x", "4343WA1", "4343W", "115200"}, {f.pCore, f.pType, f.sType, f.pBaudRate})
+        Assert.Equal(1000, f.reset_timeout)
+        Assert.False(f.ComboBox14.Enabled)
+    End Sub
+
+End Class
