@@ -2,16 +2,9 @@ Public Class AccessPointTests
 
     ' Opens Form13 over Form1 as the Setup handler does; once it shows, act runs inside the modal loop.
     Private Shared Function OpenForm13(act As Action(Of Form13)) As Integer
-        Dim f13 = CalleTec.My.MyProject.Forms.Form13
-        Dim h As EventHandler = Sub(s, e)
-                                    If f13.Visible Then f13.BeginInvoke(Sub() act(f13))
-                                End Sub
-        AddHandler f13.VisibleChanged, h
-        Try
-            Return f13.ShowDialog(CalleTec.My.MyProject.Forms.Form1)
-        Finally
-            RemoveHandler f13.VisibleChanged, h
-        End Try
+        Dim f13 = CalleTec.My.MyProject.Forms.Form13, r As Integer
+        WhileShown(f13, Sub() act(f13), Sub() r = f13.ShowDialog(CalleTec.My.MyProject.Forms.Form1))
+        Return r
     End Function
 
     <Fact>

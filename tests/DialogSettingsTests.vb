@@ -1,19 +1,5 @@
 Public Class DialogSettingsTests
 
-    ' Clicks Form1's menu item; once the dialog shows, act sets its controls and clicks OK or Cancel
-    ' inside the modal loop.
-    Private Shared Sub OpenFromMenu(item As ToolStripItem, dlg As Form, act As Action)
-        Dim h As EventHandler = Sub(s, e)
-                                    If dlg.Visible Then dlg.BeginInvoke(act)
-                                End Sub
-        AddHandler dlg.VisibleChanged, h
-        Try
-            item.PerformClick()
-        Finally
-            RemoveHandler dlg.VisibleChanged, h
-        End Try
-    End Sub
-
     <Fact>
     Public Sub Form2OkWritesTheWiFiFieldsThatForm1SavesAndCancelKeepsThem()
         Dim f1 = CalleTec.My.MyProject.Forms.Form1, f2 = CalleTec.My.MyProject.Forms.Form2
@@ -49,15 +35,13 @@ Public Class DialogSettingsTests
                             Return sp.BaudRate & "," & sp.Parity.ToString & "," & sp.DataBits & "," & sp.StopBits.ToString
                         End Function
             Assert.Equal("115200,None,8,One", apply())
-            Dim h As EventHandler = Sub(s, e)
-                                        If f3.Visible Then f3.BeginInvoke(Sub()
-                                                                               f3.ComboBox3.SelectedIndex = 4 : f3.ComboBox4.SelectedIndex = 2
-                                                                               f3.ComboBox5.SelectedIndex = 2
-                                                                               f3.Button1.PerformClick()
-                                                                           End Sub)
-                                    End Sub
-            AddHandler f3.VisibleChanged, h
-            Assert.Equal(DialogResult.OK, f3.ShowDialog())
+            Dim r As DialogResult
+            WhileShown(f3, Sub()
+                               f3.ComboBox3.SelectedIndex = 4 : f3.ComboBox4.SelectedIndex = 2
+                               f3.ComboBox5.SelectedIndex = 2
+                               f3.Button1.PerformClick()
+                           End Sub, Sub() r = f3.ShowDialog())
+            Assert.Equal(DialogResult.OK, r)
             Assert.Equal("115200,Space,7,OnePointFive", apply())
             Assert.Equal("1.5", f3.ComboBox5.Text)
         End Using

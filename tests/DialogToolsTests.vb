@@ -3,21 +3,12 @@ Public Class DialogToolsTests
     Private ReadOnly f As Form1 = CalleTec.My.MyProject.Forms.Form1
 
     ' Clicks the menu item; once the dialog is up, edit reads and changes its controls and OK
-    ' (or Cancel) closes it. A timer, as Shown fires only at a form's first showing.
+    ' (or Cancel) closes it.
     Private Shared Sub Run(menu As ToolStripMenuItem, dlg As Form, edit As Action, Optional ok As Boolean = True)
-        Dim t As New Timer With {.Interval = 10}
-        AddHandler t.Tick, Sub()
-                               If Not dlg.Visible Then Return
-                               t.Stop()
-                               edit()
-                               If ok Then dlg.AcceptButton.PerformClick() Else dlg.CancelButton.PerformClick()
-                           End Sub
-        t.Start()
-        Try
-            menu.PerformClick()
-        Finally
-            t.Dispose()
-        End Try
+        OpenFromMenu(menu, dlg, Sub()
+                                    edit()
+                                    If ok Then dlg.AcceptButton.PerformClick() Else dlg.CancelButton.PerformClick()
+                                End Sub)
     End Sub
 
     <Fact>
