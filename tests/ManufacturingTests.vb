@@ -6,9 +6,6 @@ Public Class ManufacturingTests
     Public Sub ManufacturingOpensFromTheMenuAndGoWithNoUnitSaysSo()
         Dim main = CalleTec.My.MyProject.Forms.Form1
         Dim f = CalleTec.My.MyProject.Forms.Form10
-        ' Mono saves settings left at their defaults as empty, which Load can't read: start from the
-        ' defaults, as a new station does.
-        CalleTec.My.MySettings.Default.Reset()
         ' Load lists the station's JTAG configurations and shows the last MAC handed out, from the
         ' tools folder and the MAC files in the working folder.
         Dim dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
