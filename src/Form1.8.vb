@@ -66,6 +66,8 @@ Partial Public Class Form1
         Form2.ComboBox1.SelectedIndex = security
         Form2.ComboBox2.SelectedIndex = dhcp
         Form2.TextBox3.Text = ipaddr
+        Form2.TextBox4.Text = netmsk
+        Form2.TextBox5.Text = gateway
 
         ' The fields are saved after the dialog returns, whatever its result. netmsk and gateway
         ' are not saved here.

@@ -12,6 +12,8 @@ Public Class Form2
         Form1.security = ComboBox1.SelectedIndex
         Form1.dhcp = ComboBox2.SelectedIndex
         Form1.ipaddr = TextBox3.Text
+        Form1.netmsk = TextBox4.Text
+        Form1.gateway = TextBox5.Text
     End Sub
 
 End Class

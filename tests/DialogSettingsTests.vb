@@ -4,23 +4,25 @@ Public Class DialogSettingsTests
     Public Sub Form2OkWritesTheWiFiFieldsThatForm1SavesAndCancelKeepsThem()
         Dim f1 = CalleTec.My.MyProject.Forms.Form1, f2 = CalleTec.My.MyProject.Forms.Form2
         f1.ssid = "old" : f1.pass = "pw" : f1.security = 4 : f1.dhcp = 1 : f1.ipaddr = "ip"
+        f1.netmsk = "nm" : f1.gateway = "gw"
         Dim shown As String = Nothing
         OpenFromMenu(f1.ConfigureToolStripMenuItem7, f2, Sub()
-                                                            shown = f2.TextBox1.Text & "," & f2.ComboBox1.Text & "," & f2.ComboBox2.Text
+                                                            shown = f2.TextBox1.Text & "," & f2.ComboBox1.Text & "," & f2.ComboBox2.Text & "," & f2.TextBox4.Text & "," & f2.TextBox5.Text
                                                             f2.TextBox1.Text = "lab" : f2.TextBox2.Text = "key" : f2.TextBox3.Text = "ip2"
+                                                            f2.TextBox4.Text = "255.255.255.0" : f2.TextBox5.Text = "10.0.0.1"
                                                             f2.ComboBox1.SelectedIndex = 3 : f2.ComboBox2.SelectedIndex = 0
                                                             f2.Button1.PerformClick()
                                                         End Sub)
-        Assert.Equal("old,WPA-Mixed,DHCP", shown)
-        Assert.Equal({"lab", "key", "3", "0", "ip2"}, {f1.ssid, f1.pass, CStr(f1.security), CStr(f1.dhcp), f1.ipaddr})
+        Assert.Equal("old,WPA-Mixed,DHCP,nm,gw", shown)
+        Assert.Equal({"lab", "key", "3", "0", "ip2", "255.255.255.0", "10.0.0.1"}, {f1.ssid, f1.pass, CStr(f1.security), CStr(f1.dhcp), f1.ipaddr, f1.netmsk, f1.gateway})
         Dim st = CalleTec.My.MySettings.Default
         Assert.Equal({"lab", "key", "3", "0", "ip2"}, {st.SSID, st.PASS, st.SECURITY, st.DHCP, st.IPADDR})
 
         OpenFromMenu(f1.ConfigureToolStripMenuItem7, f2, Sub()
-                                                            f2.TextBox1.Text = "x" : f2.ComboBox1.SelectedIndex = 0
+                                                            f2.TextBox1.Text = "x" : f2.ComboBox1.SelectedIndex = 0 : f2.TextBox5.Text = "x"
                                                             f2.Button2.PerformClick()
                                                         End Sub)
-        Assert.Equal({"lab", "3", "lab"}, {f1.ssid, CStr(f1.security), st.SSID})
+        Assert.Equal({"lab", "3", "lab", "10.0.0.1"}, {f1.ssid, CStr(f1.security), st.SSID, f1.gateway})
     End Sub
 
     <Fact>
