@@ -69,7 +69,7 @@ Partial Public Class Form10
         For Each foundfile As String In My.Computer.FileSystem.GetFiles(dir & "\download\Tools\OpenOCD\", FileIO.SearchOption.SearchAllSubDirectories, "BC*.cfg")
             Dim tempName As String = foundfile
             ' Drops the folder and the 4-character ".cfg", so "BC1.cfg" is listed as "BC1".
-            tempName = tempName.Substring(tempName.LastIndexOf("\") + 1)
+            tempName = tempName.Substring(tempName.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
             tempName = tempName.Substring(0, tempName.Length - 4)
             ComboBox5.Items.Add(tempName)
             ComboBox6.Items.Add(tempName)

@@ -7,17 +7,14 @@ Public Class ManufacturingTests
         Dim main = CalleTec.My.MyProject.Forms.Form1
         Dim f = CalleTec.My.MyProject.Forms.Form10
         ' Load lists the station's JTAG configurations and shows the last MAC handed out, from the
-        ' tools folder and the MAC files in the working folder.
-        Dim dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(Path.Combine(dir, "download", "Tools", "OpenOCD"))
-        File.WriteAllText(Path.Combine(dir, "mac.cvs"), "C4:7F:51:00:01:00" & vbCrLf)
-        File.WriteAllText(Path.Combine(dir, "mac_used.cvs"), "C4:7F:51:00:00:FF,00000000-00000000-00000000,43362A2" & vbCrLf)
+        ' tools folder and the MAC files shipped beside the program.
         Dim cwd = Environment.CurrentDirectory
-        Environment.CurrentDirectory = dir
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         Try
             main.ManufacturingToolStripMenuItem1.PerformClick()
             Assert.True(f.Visible)
             Assert.Equal("C4:7F:51:00:00:FF", f.TextBox3.Text)
+            Assert.Contains("BCM9WCD1EVAL1", f.ComboBox5.Items.Cast(Of String))
             Assert.Equal("43362", f.sType)
             Assert.Equal(Color.Yellow, f.OvalShape1.FillColor)
             Assert.NotNull(f.PictureBox1.Image)
@@ -28,7 +25,6 @@ Public Class ManufacturingTests
         Finally
             f.Hide()
             Environment.CurrentDirectory = cwd
-            Directory.Delete(dir, True)
         End Try
     End Sub
 
