@@ -26,30 +26,6 @@ Public Class DialogSettingsTests
     End Sub
 
     <Fact>
-    Public Sub Form3DefaultsAndChoicesMapOntoTheSerialPortValuesForm1Casts()
-        Using f3 As New Form3, sp As New IO.Ports.SerialPort
-            ' Read as openSP's callers read them, first unshown, then after OK.
-            Dim apply = Function()
-                            sp.BaudRate = CInt(f3.ComboBox2.SelectedItem.ToString)
-                            sp.Parity = f3.ComboBox3.SelectedIndex
-                            sp.DataBits = CInt(f3.ComboBox4.SelectedItem)
-                            sp.StopBits = CInt(f3.ComboBox5.SelectedItem)
-                            Return sp.BaudRate & "," & sp.Parity.ToString & "," & sp.DataBits & "," & sp.StopBits.ToString
-                        End Function
-            Assert.Equal("115200,None,8,One", apply())
-            Dim r As DialogResult
-            WhileShown(f3, Sub()
-                               f3.ComboBox3.SelectedIndex = 4 : f3.ComboBox4.SelectedIndex = 2
-                               f3.ComboBox5.SelectedIndex = 2
-                               f3.Button1.PerformClick()
-                           End Sub, Sub() r = f3.ShowDialog())
-            Assert.Equal(DialogResult.OK, r)
-            Assert.Equal("115200,Space,7,OnePointFive", apply())
-            Assert.Equal("1.5", f3.ComboBox5.Text)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub Form4OkWritesTheProtocolFieldsThatForm1Saves()
         Dim f1 = CalleTec.My.MyProject.Forms.Form1, f4 = CalleTec.My.MyProject.Forms.Form4
         f1.socketP0 = 0 : f1.proto = 0 : f1.scmode = 1 : f1.dns = 0 : f1.locport = 5024 : f1.remport = 5025

@@ -1,0 +1,67 @@
+' The jobs that go over Form1's serial port to the module at its far end (the stand-ins in stubs/).
+Public Class SerialLinkTests
+
+    Private ReadOnly f As Form1 = CalleTec.My.MyProject.Forms.Form1
+
+    Public Sub New()
+        ' The window shows, as the program shows it: its buttons click only then, and replies reach
+        ' its terminal through its message loop.
+        f.Show()
+    End Sub
+
+    ' Setup > Serial Port > Configure/Open with the dialog's first port, COM1, as a person does.
+    Private Sub OpenCom1()
+        f.hostif = "UART"
+        OpenFromMenu(f.ConfigureToolStripMenuItem3, CalleTec.My.MyProject.Forms.Form3, Sub() CalleTec.My.MyProject.Forms.Form3.Button1.PerformClick())
+    End Sub
+
+    ' Runs the window's messages until the terminal shows text, or five seconds pass.
+    Private Sub WaitForTerminal(text As String)
+        Dim sw = Diagnostics.Stopwatch.StartNew()
+        While Not f.TextBox1.Text.Contains(text) AndAlso sw.ElapsedMilliseconds < 5000
+            Application.DoEvents()
+        End While
+    End Sub
+
+    <Fact>
+    Public Sub ConfigureOpenOpensCom1AndTheTitleShowsIt()
+        OpenCom1()
+        Assert.True(f.SerialPort1.IsOpen)
+        Assert.EndsWith("COM1:115200,8,n,1", f.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SendSetsTheNetworkNameAndStatusConnectionShowsIt()
+        OpenCom1()
+        f.TextBox1.Clear()
+        f.TextBox3.Text = "C1=MyNet"
+        f.Button1.PerformClick()
+        WaitForTerminal("OK" & vbCrLf & "> ")
+        f.ConnectionToolStripMenuItem.PerformClick()
+        Assert.Contains(vbCrLf & "MyNet" & vbCrLf & "OK" & vbCrLf & "> ", f.TextBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub AccessPointSetupShowsWhatItsPreviousOkSent()
+        OpenCom1()
+        Dim d = CalleTec.My.MyProject.Forms.Form13, shown = ""
+        OpenFromMenu(f.SetupToolStripMenuItem1, d, Sub()
+                                                       d.TextBox5.Text = "secret"
+                                                       d.Button1.PerformClick()
+                                                   End Sub)
+        OpenFromMenu(f.SetupToolStripMenuItem1, d, Sub()
+                                                       shown = String.Join("|", d.TextBox1.Text, d.TextBox2.Text, d.TextBox3.Text, d.TextBox4.Text, d.TextBox5.Text, d.TextBox6.Text)
+                                                       d.Button2.PerformClick()
+                                                   End Sub)
+        Assert.Contains("|secret|", shown)
+    End Sub
+
+    <Fact>
+    Public Sub SoftwareResetFinishesOnTheStartUpLine()
+        OpenCom1()
+        f.TextBox1.Clear()
+        f.SoftwareResetZRToolStripMenuItem.PerformClick()
+        Assert.Matches("2011-20.*" & vbCrLf & "OK" & vbCrLf & "> $", f.TextBox1.Text)
+    End Sub
+
+End Class
