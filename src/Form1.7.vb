@@ -416,6 +416,7 @@ Partial Public Class Form1
                             End If
                     End Select
                     If appCancel Then
+                        Unblk()
                         Return result
                     End If
                     rcv = ""

@@ -7,7 +7,7 @@ Partial Public Class Form10
 
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
-    Public prompt As String
+    Public prompt As String = vbCrLf & "> "
     Public reset_timeout As Integer
     ''' <summary>
     ''' Arrays indexed by zero-based unit number (messages print unit + 1), four units each.

@@ -122,7 +122,7 @@ Namespace Global.System.IO.Ports
             Write(bytes, 0, bytes.Length)
         End Sub
 
-        ' A reply to a port closed since its command was written is dropped. The event is raised on
+        ' A reply that arrives while the port is closed is lost, as on a line. The event is raised on
         ' a thread of its own, so a handler that waits on the window holds up no later reply.
         Private Sub Deliver(reply As Byte(), m As WiFiModule)
             If wired IsNot m Then Return

@@ -66,6 +66,11 @@ Friend Class WiFiModule
             Case "ZR" : Return StartUp
             Case "Z5" : Return Kept("Z4")
             Case "Z8" : Return Kept("Z7")
+            Case "A?"
+                ' The access point's settings in the order Access Point Setup reads them, from what
+                ' it sent: AS=web page,SSID, Z6=, AC=, A1=, A2= and AL=.
+                Dim ssid As String = Kept("AS")
+                Return String.Join(",", ssid.Substring(ssid.IndexOf(","c) + 1), Kept("Z6"), Kept("AC"), Kept("A1"), Kept("A2"), "", Kept("AL"), "")
         End Select
         If cmd.Length = 2 AndAlso cmd(1) = "?"c Then
             ' X? answers the values kept under the keys that begin with X, in key order.

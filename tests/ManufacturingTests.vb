@@ -21,6 +21,7 @@ Public Class ManufacturingTests
 
             f.Button9.PerformClick()
             Assert.Contains("ERROR - No test unit selected", main.TextBox1.Text)
+            Assert.EndsWith("*" & vbCrLf & vbCrLf & "> ", main.TextBox1.Text)
             Assert.Equal(Color.Green, f.Button9.BackColor)
         Finally
             f.Hide()

@@ -46,14 +46,32 @@ Public Class SerialLinkTests
         OpenCom1()
         Dim d = CalleTec.My.MyProject.Forms.Form13, shown = ""
         OpenFromMenu(f.SetupToolStripMenuItem1, d, Sub()
-                                                       d.TextBox5.Text = "secret"
+                                                       d.TextBox1.Text = "ApNet" : d.TextBox2.Text = "ip" : d.TextBox3.Text = "6"
+                                                       d.TextBox4.Text = "3" : d.TextBox5.Text = "secret" : d.TextBox6.Text = "al"
                                                        d.Button1.PerformClick()
                                                    End Sub)
         OpenFromMenu(f.SetupToolStripMenuItem1, d, Sub()
                                                        shown = String.Join("|", d.TextBox1.Text, d.TextBox2.Text, d.TextBox3.Text, d.TextBox4.Text, d.TextBox5.Text, d.TextBox6.Text)
                                                        d.Button2.PerformClick()
                                                    End Sub)
-        Assert.Contains("|secret|", shown)
+        Assert.Equal("ApNet|ip|6|3|secret|al", shown)
+    End Sub
+
+    <Fact>
+    Public Sub AccessPointCancelledFromHelpDebugLeavesRepliesShowing()
+        OpenCom1()
+        ' Help > Debug > Cancel, clicked while Access Point (A0) waits for a station.
+        Dim cancel As New Timer With {.Interval = 200}
+        AddHandler cancel.Tick, Sub()
+                                    cancel.Stop()
+                                    f.CancelToolStripMenuItem.PerformClick()
+                                End Sub
+        cancel.Start()
+        f.AccessPointToolStripMenuItem.PerformClick()
+        f.TextBox3.Text = "I?"
+        f.Button1.PerformClick()
+        WaitForTerminal("ISM43362-M3G-L44")
+        Assert.Contains("ISM43362-M3G-L44", f.TextBox1.Text)
     End Sub
 
     <Fact>
