@@ -129,6 +129,7 @@ Partial Public Class Form1
                 pass = My.Settings.PASS
                 security = Convert.ToInt32(My.Settings.SECURITY)
                 dhcp = Convert.ToInt32((My.Settings.DHCP))
+                ipaddr = My.Settings.IPADDR
 
                 ' cloud settings
                 socketP0 = My.Settings.SOCKETP0
