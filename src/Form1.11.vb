@@ -46,6 +46,8 @@ Partial Public Class Form1
             End If
         End If
         If (jtag = "ST-Link") Then
+            fname = stLinkPath
+            cmd = " -Rst"
 
             If (jtagDebug) Then
                 printText(vbCrLf + vbCrLf + "CMD: """ + fname + """" + cmd + vbCrLf + vbCrLf)
