@@ -413,7 +413,7 @@ Partial Public Class Form1
         ' returned and no file is written.
         If MACaddr <= lmac Then
             printError("[PRGMMAC] MAC Error please contect Pellemex ")
-            displayText("[DBGMAC] Current = " & hMAC & " Last = " & lastMac & vbCrLf)
+            displayText("[DBGMAC] Current = " & phyAddr(0) & " Last = " & lastMac & vbCrLf)
             displayText("[DBGMAC] Calc = " & MACaddr + 0 & " Last = " & lmac & vbCrLf)
             str = "0"
         Else
@@ -433,7 +433,6 @@ Partial Public Class Form1
             End If
 
             displayText(vbCrLf & "[PRGMMAC] Programming MAC address " & mac & " in OTP" & vbCrLf)
-            Call updateUsedMAC(mac, Form10.ComboBox9.SelectedItem)
 
             If type = "43362A2" Then
                 ' Every type advances by one; from here MACaddr is the next free address, not the
@@ -489,6 +488,8 @@ Partial Public Class Form1
 
                 SWmac.WriteLine(hMAC & "," & phyAddr(1))
                 SWmac.Close()
+                ' The address is logged as used only once mac.cvs has moved past it.
+                Call updateUsedMAC(mac, Form10.ComboBox9.SelectedItem)
 
                 ' mac_loc 1 appends "1" so writeOTPFile uses slot 1. Any other value skips the OTP
                 ' write, even though mac.cvs has already advanced.

@@ -102,7 +102,7 @@ Partial Public Class Form1
 
                     displayText("[PRGMMAC] Test string:   " & testString1 & vbCrLf)
 
-                    If s.IndexOf(testString1) > 0 Then
+                    If s.IndexOf(testString1) > -1 Then
                         z = s.IndexOf(testString1)
                         displayText("[PRGMMAC] MAC found(" & z / 5 & "): " & s.Substring(z, 30) & vbCrLf)
                         displayText("[PRGMMAC] Unit " & unit & " - Programming MAC address Passed!" & vbCrLf)
@@ -118,11 +118,11 @@ Partial Public Class Form1
                 Else
                     printError("[PRGMMAC] Unit " & unit & " - Programming MAC address failed!" & vbCrLf)
                     runWL = 0
-                    proc.Kill()
                 End If
             Else
                 printError("[PRGMMAC] Unit " & unit & " - Process didn't exit, possible MAC address failure!" & vbCrLf)
                 runWL = 0
+                proc.Kill()
             End If
 
             My.Computer.FileSystem.DeleteFile("otp.bin")
@@ -206,7 +206,6 @@ Partial Public Class Form1
         Dim retProd As String
         Dim macField() As String = Nothing
 
-        txtParser = New Microsoft.VisualBasic.FileIO.TextFieldParser("mac.cvs")
         Dim data(256) As Byte
         Dim s As String = ""
 
@@ -235,6 +234,7 @@ Partial Public Class Form1
 
         displayText("[PRGMMAC] started" & vbCrLf & "> ")
 
+        txtParser = New Microsoft.VisualBasic.FileIO.TextFieldParser("mac.cvs")
         txtParser.TextFieldType = Microsoft.VisualBasic.FileIO.FieldType.Delimited
         txtParser.SetDelimiters(",")
         While Not txtParser.EndOfData
@@ -265,11 +265,6 @@ Partial Public Class Form1
 
         mact_f = Microsoft.VisualBasic.Right("00000" & Hex(mactmp), 6)
         retProd = "C4:7F:51:" & mact_f.Substring(0, 2) & ":" & mact_f.Substring(2, 2) & ":" & mact_f.Substring(4, 2)
-        ' The pool is advanced before the dialog, the OTP write and the script. A cancelled or
-        ' failed unit still uses up this address.
-        txtWriter = My.Computer.FileSystem.OpenTextFileWriter("mac.cvs", False)
-        txtWriter.WriteLine(retProd & "," & macTbl(1))
-        txtWriter.Close()
 
         ' 16777216 is 2^24, the whole space under the fixed C4:7F:51 prefix. 15938355 is 95% of
         ' it.
@@ -281,6 +276,12 @@ Partial Public Class Form1
             displayText("***** No MAC addresses left! *****" & vbCrLf & "> ")
             Exit Sub
         End If
+
+        ' The pool is advanced before the dialog, the OTP write and the script. A cancelled or
+        ' failed unit still uses up this address.
+        txtWriter = My.Computer.FileSystem.OpenTextFileWriter("mac.cvs", False)
+        txtWriter.WriteLine(retProd & "," & macTbl(1))
+        txtWriter.Close()
 
         Using ofdAPK As New OpenFileDialog
             ofdAPK.Filter = "All Files(*.*)|*.*"
@@ -322,8 +323,10 @@ Partial Public Class Form1
 
         ' The port is closed so mac.bat can use the same COM port, whose number is passed below.
         ' Every path after this must reopen it.
-        SerialPort1.DiscardInBuffer()
-        SerialPort1.Close()
+        If SerialPort1.IsOpen Then
+            SerialPort1.DiscardInBuffer()
+            SerialPort1.Close()
+        End If
 
         exitcode = 0
 
@@ -349,6 +352,7 @@ Partial Public Class Form1
                 End If
             Else
                 displayText("Process did not exit!" & vbCrLf)
+                proc.Kill()
             End If
         Catch ex As Exception
         End Try
@@ -498,8 +502,12 @@ skipreprogram:
         Dim p As Integer = 0
 
         For i = 1 To sd.Length Step 2
-            ' A non-hex pair makes Convert.ToInt32 throw here.
-            ab(p) = Convert.ToInt32(Mid(sd, i, 2), 16)
+            Try
+                ab(p) = Convert.ToInt32(Mid(sd, i, 2), 16)
+            Catch ex As FormatException
+                MsgBox("Raw data must be hex digit pairs", vbCritical, "Send Raw Data Packet")
+                Exit Sub
+            End Try
             p = p + 1
         Next
 

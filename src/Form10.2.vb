@@ -19,6 +19,8 @@ Partial Public Class Form10
             Dim pwrret As Integer
             Dim pf(3) As Integer, expectedMAC(3) As String
 
+            ' A click that arrives while a run waits (yellow) starts no second run inside it.
+            If Button9.BackColor = Color.Yellow Then Exit Sub
             foldername = "BCM9WCD1EVAL1_"
             ReDim my_args_in(3)
             androidVer = ""
@@ -176,7 +178,8 @@ Partial Public Class Form10
                     ' Wait only when the launch condition above was true, using the identical
                     ' test. A worker that never started never sets its bw flag, so this loop would
                     ' spin forever. DoEvents keeps the form responsive while spinning, so other UI
-                    ' events, including a second click, can run inside this loop.
+                    ' events can run inside this loop; a second click on this button returns at
+                    ' once.
                     Do While bw1_finshed = 0
                         Application.DoEvents() 'let others threads process
                     Loop
@@ -246,6 +249,7 @@ Partial Public Class Form10
             '''''''''''''''''''''' MAC Progam '''''''''''''''''''''' 
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             If mac = 0 Then
+                startTime = GetTickCount()
                 printText7("[TESTING] Program MAC addresses..." & prompt)
 
                 If (unit(0) = 0) And ComboBox5.SelectedItem <> "" Then
@@ -346,8 +350,6 @@ Partial Public Class Form10
                     End If
 
                 End If
-                ' startTime is last set by the MFG block. When fmfg = 1 this figure covers MFG
-                ' plus MAC programming, not MAC alone.
                 printText7("[PRGMMAC] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & vbCrLf & "> ")
             End If
 
@@ -489,10 +491,9 @@ Partial Public Class Form10
                     If retstr = Nothing Then
                         retval = 0
                     Else
-                        ' This assumes the received text contains a "C". If it does not, IndexOf
-                        ' returns -1 and Substring(-1) throws ArgumentOutOfRangeException. The
+                        ' The text is shown from its first "C", or whole if it holds none. The
                         ' same holds for every other reset check below.
-                        retstr = retstr.Substring(retstr.IndexOf("C"))
+                        retstr = retstr.Substring(Math.Max(retstr.IndexOf("C"), 0))
                         Form1.displayText(retstr)
                     End If
 
@@ -529,7 +530,7 @@ Partial Public Class Form10
                     If retstr = Nothing Then
                         retval = 0
                     Else
-                        retstr = retstr.Substring(retstr.IndexOf("C"))
+                        retstr = retstr.Substring(Math.Max(retstr.IndexOf("C"), 0))
                         Form1.displayText(retstr)
                     End If
 
@@ -561,7 +562,7 @@ Partial Public Class Form10
                     If retstr = Nothing Then
                         retval = 0
                     Else
-                        retstr = retstr.Substring(retstr.IndexOf("C"))
+                        retstr = retstr.Substring(Math.Max(retstr.IndexOf("C"), 0))
                         Form1.displayText(retstr)
                     End If
 
@@ -593,7 +594,7 @@ Partial Public Class Form10
                     If retstr = Nothing Then
                         retval = 0
                     Else
-                        retstr = retstr.Substring(retstr.IndexOf("C"))
+                        retstr = retstr.Substring(Math.Max(retstr.IndexOf("C"), 0))
                         Form1.displayText(retstr)
                     End If
 
@@ -633,7 +634,7 @@ Partial Public Class Form10
                     If retstr = Nothing Then
                         retval = 0
                     Else
-                        retstr = retstr.Substring(retstr.IndexOf("C"))
+                        retstr = retstr.Substring(Math.Max(retstr.IndexOf("C"), 0))
                         Form1.displayText(vbCrLf & retstr & vbCrLf)
                     End If
 
@@ -670,7 +671,7 @@ Partial Public Class Form10
                     If retstr = Nothing Then
                         retval = 0
                     Else
-                        retstr = retstr.Substring(retstr.IndexOf("C"))
+                        retstr = retstr.Substring(Math.Max(retstr.IndexOf("C"), 0))
                         Form1.displayText(retstr)
                     End If
 
@@ -701,7 +702,7 @@ Partial Public Class Form10
                     If retstr = Nothing Then
                         retval = 0
                     Else
-                        retstr = retstr.Substring(retstr.IndexOf("C"))
+                        retstr = retstr.Substring(Math.Max(retstr.IndexOf("C"), 0))
                         Form1.displayText(retstr)
                     End If
                     retstr = ""
@@ -731,7 +732,7 @@ Partial Public Class Form10
                     If retstr = Nothing Then
                         retval = 0
                     Else
-                        retstr = retstr.Substring(retstr.IndexOf("C"))
+                        retstr = retstr.Substring(Math.Max(retstr.IndexOf("C"), 0))
                         Form1.displayText(retstr)
                     End If
 

@@ -140,9 +140,13 @@ Partial Public Class Form10
             CheckBox5.Checked = True
             CheckBox6.Checked = False
             NumericUpDown1.Value = -60
+            ' The buttons toggle, so each starts from off (1) and its click turns it on, as in
+            ' Load.
+            mac = 1
             Button7.PerformClick()
-            ' Button12 toggles, so this flips flash from its current value.
+            flash = 1
             Button12.PerformClick()
+            test = 1
             Button8.PerformClick()
 
         End If
@@ -379,7 +383,7 @@ Partial Public Class Form10
         Form1.sendCMDBlocking("CD", 1000)
         Form1.rcvDataBlocking("Z5", data)
         mac = System.Text.Encoding.GetEncoding(437).GetChars(data)
-        mac = mac.TrimStart(vbLf).TrimStart(vbCr).Substring(0, 17)
+        mac = mac.TrimStart(vbCr, vbLf).Substring(0, 17)
         Form1.displayText("[TEST   ] MAC: " & mac & prompt)
         If mac.Substring(0, 8) = "C4:7F:51" Then
         ElseIf mac.TrimStart(vbLf).Substring(0, 8) = "B0:38:29" Then

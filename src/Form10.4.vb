@@ -11,6 +11,9 @@ Partial Public Class Form10
     Public bw3_finshed As Integer
     Public bw4_finshed As Integer
     Public retstrn(3) As String
+    ' The window's Form1, for the workers: a default form instance belongs to the thread that asks
+    ' for it, so on a worker thread Form1 is a new hidden form.
+    Private ReadOnly main As Form1 = Form1
 
     Public psState As Integer
 
@@ -179,7 +182,7 @@ Partial Public Class Form10
             If remac = "" Then
                 Form1.mac_loc = Int(defaultLoc)
             Else
-                If Int(remac) < 2 And Int(remac) > -1 Then
+                If IsNumeric(remac) AndAlso Int(remac) < 2 AndAlso Int(remac) > -1 Then
                     Form1.mac_loc = Int(remac)
                     Form1.displayText("[REMAC  ] Location set: " & CStr(Form1.mac_loc) & vbCrLf)
                 Else
@@ -197,7 +200,8 @@ Partial Public Class Form10
 
     ''' <summary>
     ''' Runs on a worker thread. It writes only slot 0 of flash_results and retstrn; workers 2 to 4
-    ''' write slots 1 to 3.
+    ''' write slots 1 to 3. Its lines go to the window through main; flashSTM32 runs on this
+    ''' thread's own Form1, whose output comes back in tmpstr.
     ''' </summary>
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Dim args() As String
@@ -207,12 +211,12 @@ Partial Public Class Form10
         ' RunWorkerCompleted as e.Error.
         flash_results(0) = 0
         args = e.Argument
-        Form1.displayText("args(0) = " & args(0).ToString)
-        Form1.displayText("args(1) = " & args(1).ToString)
-        Form1.displayText("args(2) = " & args(2).ToString)
+        main.displayText("args(0) = " & args(0).ToString)
+        main.displayText("args(1) = " & args(1).ToString)
+        main.displayText("args(2) = " & args(2).ToString)
         tmpstr = args(2).ToString()
         Form1.flashSTM32(args(0), args(1), tmpstr)
-        Form1.displayText(tmpstr)
+        main.displayText(tmpstr)
         ' Success is read from the tool's output text: "wrote" for every core except bcm4390x,
         ' "download" for bcm4390x.
         If pCore <> "bcm4390x" Then
@@ -248,9 +252,9 @@ Partial Public Class Form10
         Dim tmpstr As String = Nothing
         flash_results(1) = 0
         args = e.Argument
-        Form1.displayText("args(0) = " & args(0).ToString)
-        Form1.displayText("args(1) = " & args(1).ToString)
-        Form1.displayText("args(2) = " & args(2).ToString)
+        main.displayText("args(0) = " & args(0).ToString)
+        main.displayText("args(1) = " & args(1).ToString)
+        main.displayText("args(2) = " & args(2).ToString)
         tmpstr = args(2).ToString()
         Form1.flashSTM32(args(0), args(1), tmpstr)
 
@@ -284,9 +288,9 @@ Partial Public Class Form10
         Dim tmpstr As String = Nothing
         flash_results(2) = 0
         args = e.Argument
-        Form1.displayText("args(0) = " & args(0).ToString)
-        Form1.displayText("args(1) = " & args(1).ToString)
-        Form1.displayText("args(2) = " & args(2).ToString)
+        main.displayText("args(0) = " & args(0).ToString)
+        main.displayText("args(1) = " & args(1).ToString)
+        main.displayText("args(2) = " & args(2).ToString)
         tmpstr = args(2).ToString()
         Form1.flashSTM32(args(0), args(1), tmpstr)
 
@@ -321,9 +325,9 @@ Partial Public Class Form10
         Dim tmpstr As String = Nothing
         flash_results(3) = 0
         args = e.Argument
-        Form1.displayText("args(0) = " & args(0).ToString)
-        Form1.displayText("args(1) = " & args(1).ToString)
-        Form1.displayText("args(2) = " & args(2).ToString)
+        main.displayText("args(0) = " & args(0).ToString)
+        main.displayText("args(1) = " & args(1).ToString)
+        main.displayText("args(2) = " & args(2).ToString)
         tmpstr = args(2).ToString()
         Form1.flashSTM32(args(0), args(1), tmpstr)
 
@@ -466,7 +470,8 @@ Partial Public Class Form10
         rvalue = 0
         Try
 
-            If ComboBox10.SelectedItem <> "" And ComboBox10.SelectedItem <> "None" And ComboBox10.SelectedItem <> Nothing Then
+            ' "NONE" is the entry getSerialPortNames lists when it finds no supply's port.
+            If ComboBox10.SelectedItem <> "" And ComboBox10.SelectedItem <> "None" And ComboBox10.SelectedItem <> "NONE" And ComboBox10.SelectedItem <> Nothing Then
                 l = IO.Ports.SerialPort.GetPortNames()
                 If l.GetUpperBound(0) > -1 Then
                     port = ComboBox10.SelectedItem
@@ -482,17 +487,14 @@ Partial Public Class Form10
             If Form1.SerialPort1.IsOpen Then
                 If state = 0 Then
                     Form1.displayText(vbCrLf & "[POWER  ] OFF" & prompt)
-                    ' Visual Basic strings have no escape sequences, so "\r\n" is sent as the four
-                    ' literal characters backslash, r, backslash, n, not as CR LF. The same holds
-                    ' for every command string in this method.
-                    cmd = "OUTPUT0\r\n"
+                    cmd = "OUTPUT0" & vbCrLf
                     Form1.SerialPort1.Write(cmd, 0, cmd.Length)
                 ElseIf state = 1 Then
                     Form1.displayText(vbCrLf & "[POWER  ] ON" & prompt)
-                    cmd = "OUTPUT1\r\n"
+                    cmd = "OUTPUT1" & vbCrLf
                     Form1.SerialPort1.Write(cmd, 0, cmd.Length)
                     retStr = ""
-                    cmd = "STATUS?\r\n"
+                    cmd = "STATUS?" & vbCrLf
                     status = Form1.rcvUartBlocking(cmd, vbLf, retStr, timeout)
                     status_s = retStr
 
@@ -501,21 +503,21 @@ Partial Public Class Form10
 
                 ElseIf state = 3 Then
                     Form1.displayText(vbCrLf & "[POWER  ] Current Off" & prompt)
-                    cmd = "ISET10.000\r\n"
+                    cmd = "ISET10.000" & vbCrLf
 
                     Form1.SerialPort1.Write(cmd, 0, cmd.Length)
                 ElseIf state = 4 Then
                     Form1.displayText(vbCrLf & "[POWER  ] Voltage" & prompt)
 
                     retStr = ""
-                    cmd = "VOUT1?:\r\n"
+                    cmd = "VOUT1?:" & vbCrLf
                     status = Form1.rcvUartBlocking(cmd, vbLf, retStr, timeout)
                     retVal = retStr
                     Form1.displayText("CMD: " & cmd & " Response:(" & CStr(status) & ") " & retVal & vbCrLf)
                 ElseIf state = 5 Then
                     Form1.displayText(vbCrLf & "[POWER  ] Current" & prompt)
                     retStr = ""
-                    cmd = "IOUT1?:\r\n"
+                    cmd = "IOUT1?:" & vbCrLf
                     status = Form1.rcvUartBlocking(cmd, vbLf, retStr, timeout)
                     cur_str = retStr
                     Form1.displayText("CMD: " & cmd & " Response:(" & CStr(status) & ") " & cur_str & vbCrLf)
@@ -531,7 +533,7 @@ Partial Public Class Form10
                     ' 10 status and 18 readback calls.
                     Do While status_s.Contains("01") = False And status_s.Contains("10") = False And status_s.Contains("11") = False
                         retStr = ""
-                        cmd = "STATUS?\r\n"
+                        cmd = "STATUS?" & vbCrLf
                         status = Form1.rcvUartBlocking(cmd, vbLf, retStr, timeout)
                         status_s = retStr
                         Form1.displayText("CMD(" & CStr(10 - tmp2) & "): " & cmd & " Response: (" & CStr(status) & ") " & status_s & vbCrLf)
@@ -541,12 +543,12 @@ Partial Public Class Form10
                         End If
 
                         retStr = ""
-                        cmd = "VOUT1?:\r\n"
+                        cmd = "VOUT1?:" & vbCrLf
                         status = Form1.rcvUartBlocking(cmd, vbLf, retStr, timeout)
                         retVal = retStr
                         Form1.displayText("CMD: " & cmd & " Response:(" & CStr(status) & ") " & retVal & vbCrLf)
                         retStr = ""
-                        cmd = "IOUT1?:\r\n"
+                        cmd = "IOUT1?:" & vbCrLf
                         status = Form1.rcvUartBlocking(cmd, vbLf, retStr, timeout)
                         cur_str = retStr
                         Form1.displayText("CMD: " & cmd & " Response:(" & CStr(status) & ") " & cur_str & vbCrLf)
@@ -559,7 +561,7 @@ Partial Public Class Form10
         Catch e As Exception
             printError("[POWER  ] Failed to control power supply" & vbCrLf)
             printError("[POWER  ] " & e.Message & vbCrLf)
-            cmd = "OUTPUT0\r\n"
+            cmd = "OUTPUT0" & vbCrLf
             Form1.SerialPort1.Write(cmd, 0, cmd.Length)
             rvalue = -1
         End Try

@@ -309,7 +309,7 @@ Partial Public Class Form10
                     dialog.FilterIndex = 5
             End Select
             answer = dialog.ShowDialog()
-            Me.TextBox1.Text = dialog.FileName
+            If answer = DialogResult.OK Then Me.TextBox1.Text = dialog.FileName
         End Using
     End Sub
     Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
@@ -343,7 +343,7 @@ Partial Public Class Form10
                     dialog.FilterIndex = 5
             End Select
             answer = dialog.ShowDialog()
-            Me.TextBox2.Text = dialog.FileName
+            If answer = DialogResult.OK Then Me.TextBox2.Text = dialog.FileName
         End Using
     End Sub
     Private Sub Button7_Click(sender As System.Object, e As System.EventArgs) Handles Button7.Click

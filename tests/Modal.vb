@@ -14,6 +14,23 @@ Public Module Modal
         End Try
     End Sub
 
+    ' Answers the message, input and file boxes that open from now on, one answer each in turn:
+    ' the DialogResult to close it with, as "OK" or "Cancel"; "OK:text" types text first.
+    Public Sub Answer(ParamArray answers As String())
+        Dim left As New Queue(Of String)(answers), last As Form = Nothing
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim dlg = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
+                               If dlg Is Nothing OrElse dlg Is last Then Return
+                               last = dlg
+                               Dim a = left.Dequeue().Split({":"c}, 2)
+                               If a.Length > 1 Then dlg.Controls.OfType(Of TextBox)().First().Text = a(1)
+                               dlg.DialogResult = [Enum].Parse(GetType(DialogResult), a(0))
+                               If left.Count = 0 Then t.Stop()
+                           End Sub
+        t.Start()
+    End Sub
+
     ' Opens dlg through Form1's menu item, as a person does.
     Public Sub OpenFromMenu(item As ToolStripItem, dlg As Form, act As Action)
         WhileShown(dlg, act, AddressOf item.PerformClick)
