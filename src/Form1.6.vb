@@ -155,6 +155,7 @@ Partial Public Class Form1
                     SerialPort1.Write(System.Text.Encoding.ASCII.GetBytes(vbCr), 0, 1)
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Critical, "sendCMDBlocking")
+                    GoTo Done
                 End Try
 
                 ' The timeout counts from after the write, in GetTickCount milliseconds.
@@ -178,7 +179,10 @@ Partial Public Class Form1
                     ' across queued chunks.
                     crlfi = wkstr.LastIndexOf(vbCrLf & "> ")
 
-                    If appCancel = True Then Exit Sub   'Cancel timeout and exit
+                    If appCancel = True Then    'Cancel timeout and exit
+                        Unblk()
+                        Exit Sub
+                    End If
 
                     If (GetTickCount() - StartTime) > timeout Then
                         displayText("[sCB]TO")
@@ -413,6 +417,8 @@ Done:
                     SerialPort1.Write(System.Text.Encoding.ASCII.GetBytes(vbCr), 0, 1)
                 Catch ex As Exception    'Get Exception from Serial Comm
                     MsgBox(ex.Message, MsgBoxStyle.Critical, "sendDataBytesBlocking-CMD")
+                    Unblk()
+                    Exit Sub
                 End Try
 
                 ' This is an optional pause between the command and the data. Its return value is
@@ -454,7 +460,10 @@ Done:
                         crlfi = data1.LastIndexOf(vbCrLf & "> ")
                         wkstr = ""
 
-                        If appCancel Then Exit Sub
+                        If appCancel Then
+                            Unblk()
+                            Exit Sub
+                        End If
 
                         If SerialPort1.BytesToWrite > 0 Then
                             displayText("[sDBB ]BTW(" & SerialPort1.BytesToWrite & ")" + vbCrLf)

@@ -346,9 +346,13 @@ Partial Public Class Form1
                 displayText("[rB   ] Field1 = " & field1 & " Field2 = " & field2 & vbCrLf)
             End If
             Blk()
-            Do While found <= 0
+            Do While found <= 0 And result <> 0
                 Do While sdrdy = 0
                     Application.DoEvents()
+                    If ((GetTickCount() - t0) And &HFFFFFFFF) > timeout Then
+                        result = 0
+                        Exit Do
+                    End If
                 Loop
                 Do While sdrdy <> 0
                     spistr = readSPI(spiRdBytes, 1)
@@ -357,8 +361,8 @@ Partial Public Class Form1
                     End If
                     buf = buf & spistr
                     Application.DoEvents()
-                    ' A timeout only leaves this read loop and sets result to 0; the outer wait
-                    ' continues until a match or appCancel.
+                    ' A timeout leaves this read loop and sets result to 0, which also ends the
+                    ' outer wait after the match test.
                     If ((GetTickCount() - t0) And &HFFFFFFFF) > timeout Then
                         result = 0
                         Exit Do
@@ -366,7 +370,7 @@ Partial Public Class Form1
                 Loop
                 Select Case fields
                     Case 1
-                        found = buf.IndexOf(responce)
+                        found = buf.IndexOf(responce) + 1
                     Case 2
                         field1 = strToken(responce, ",", 1)
                         field2 = strToken(responce, ",", 2)
@@ -380,6 +384,7 @@ Partial Public Class Form1
                         End If
                 End Select
                 If appCancel Then
+                    Unblk()
                     Return result
                 End If
                 Application.DoEvents()
@@ -404,7 +409,7 @@ Partial Public Class Form1
                     buf = buf & rcv
                     Select Case fields
                         Case 1
-                            found = buf.IndexOf(responce)
+                            found = buf.IndexOf(responce) + 1
                         Case 2
                             field1 = strToken(responce, ",", 1)
                             field2 = strToken(responce, ",", 2)
@@ -425,6 +430,7 @@ Partial Public Class Form1
                     If buf.Contains("Error") Then
                         displayText(buf & vbCrLf)
                         result = -1
+                        Unblk()
                         Return result
                     End If
                     If ((GetTickCount() - t0) And &HFFFFFFFF) > timeout Then
@@ -475,7 +481,7 @@ Partial Public Class Form1
                         pstr = ""
                         Select Case fields
                             Case 1
-                                found = buf.IndexOf(field1)
+                                found = buf.IndexOf(field1) + 1
                             Case 2
                                 p1 = InStr(buf, field1, CompareMethod.Text)
                                 p2 = InStr(p1 + 1, buf, field2, CompareMethod.Text)
@@ -494,6 +500,9 @@ Partial Public Class Form1
                         ' The timeout is checked only after a report that carried data. While
                         ' reports come back empty, the wait ends only on a match or DoStop.
                         If ((GetTickCount() - t0) And &HFFFFFFFF) > timeout Then
+                            If found = 0 Then
+                                result = 0
+                            End If
                             If op Then
                                 buf = buf & "TO" & vbCrLf & "> "
                             End If

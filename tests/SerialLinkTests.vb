@@ -17,10 +17,28 @@ Public Class SerialLinkTests
 
     ' Runs the window's messages until the terminal shows text, or five seconds pass.
     Private Sub WaitForTerminal(text As String)
+        WaitUntil(Function() f.TextBox1.Text.Contains(text))
+    End Sub
+
+    ' The same, until the terminal ends in a reply's prompt, which it must.
+    Private Sub SeePrompt()
+        WaitUntil(Function() f.TextBox1.Text.EndsWith("OK" & vbCrLf & "> "))
+        Assert.EndsWith("OK" & vbCrLf & "> ", f.TextBox1.Text)
+    End Sub
+
+    Private Sub WaitUntil(done As Func(Of Boolean))
         Dim sw = Diagnostics.Stopwatch.StartNew()
-        While Not f.TextBox1.Text.Contains(text) AndAlso sw.ElapsedMilliseconds < 5000
+        While Not done() AndAlso sw.ElapsedMilliseconds < 5000
             Application.DoEvents()
         End While
+    End Sub
+
+    ' Types cmd in the terminal's box and clicks SEND; a reply must follow.
+    Private Sub SendAndSee(cmd As String)
+        f.TextBox1.Clear()
+        f.TextBox3.Text = cmd
+        f.Button1.PerformClick()
+        SeePrompt()
     End Sub
 
     <Fact>
@@ -80,6 +98,39 @@ Public Class SerialLinkTests
         f.TextBox1.Clear()
         f.SoftwareResetZRToolStripMenuItem.PerformClick()
         Assert.Matches("2011-20.*" & vbCrLf & "OK" & vbCrLf & "> $", f.TextBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub BlockingSendsCancelledFromHelpDebugLeaveRepliesShowing()
+        OpenCom1()
+        ' Help > Debug > Cancel, then Status > Application (I?), which sends and waits.
+        f.CancelToolStripMenuItem.PerformClick()
+        Try
+            f.ApplicationToolStripMenuItem.PerformClick()
+            SendAndSee("C?")
+            ' The same with S0 typed as its command and data, which sends the data and waits.
+            SendAndSee("S1=3")
+            f.TextBox3.Text = "S0\rabc"
+            f.Button1.PerformClick()
+        Finally
+            f.appCancel = False
+        End Try
+        SendAndSee("C?")
+    End Sub
+
+    <Fact>
+    Public Sub RcvBlockingAnswersErrorMatchAndTimeout()
+        OpenCom1()
+        Dim data As String = ""
+        ' A reply holding "Error" (here the network's name) answers -1; later replies still show.
+        SendAndSee("C1=Error")
+        f.sendCMD("C?")
+        Assert.Equal(-1, f.rcvBlocking("MyNet", 1, 2000, data))
+        SendAndSee("C1=MyNet")
+        ' The reply's leading CR LF matches at its very start; nothing sent is a timeout.
+        f.sendCMD("I?")
+        Assert.Equal(1, f.rcvBlocking(vbCrLf, 1, 2000, data))
+        Assert.Equal(0, f.rcvBlocking("Accepted", 1, 300, data))
     End Sub
 
 End Class
