@@ -146,7 +146,7 @@ Partial Public Class Form1
 
         ' Each row shows 16 bytes, then the same bytes as text, with '.' for anything outside
         ' 32..126.
-        For i = 1 To len + 1
+        For i = 1 To len
             Application.DoEvents()
             loc = i - 1 + start
             If (i = 1) Then
@@ -163,7 +163,7 @@ Partial Public Class Form1
                         printText(".")
                     End If
                 Next
-                If (i + 1 < len) Then
+                If (i < len) Then
                     printText(vbCrLf & Microsoft.VisualBasic.Right("0000000" & Hex(loc + 1), 8) & ": ")
                 End If
             End If

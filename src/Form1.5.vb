@@ -397,7 +397,8 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Lists Plug and Play devices with no error code whose caption contains "(COM". It then fills
-    ''' cb with the entries that contain type. Only ManagementException is caught here.
+    ''' cb with the entries that contain type. A failed query or an unexpected device name is
+    ''' reported in a message box.
     ''' </summary>
     Sub getSerialPortNames(ByRef cb As ComboBox, ByRef type As String)
         Try
@@ -492,7 +493,7 @@ Partial Public Class Form1
 
             cb.SelectedIndex = 0
 
-        Catch err As ManagementException
+        Catch err As Exception
             MessageBox.Show("An error occurred while querying for Serial Ports: " & err.Message)
         End Try
 
@@ -522,8 +523,8 @@ Partial Public Class Form1
                 comPort = CStr(Form3.ComboBox1.SelectedItem)
 
                 ' Cuts the "name: caption" entry at the first colon, so "COM12: USB Serial Port
-                ' (COM12)" becomes "COM12".
-                comPort = comPort.Substring(0, comPort.IndexOf(":"))
+                ' (COM12)" becomes "COM12"; "NONE" stays whole and fails to open below.
+                comPort = comPort.Split(":"c)(0)
 
                 baudrate = Form3.ComboBox2.SelectedItem.ToString
 

@@ -327,6 +327,7 @@ Done:
             Try
                 SerialPort1.Write(System.Text.Encoding.ASCII.GetBytes(cmd), 0, cmd.Length)
                 SerialPort1.Write(System.Text.Encoding.ASCII.GetBytes(vbCr), 0, 1)
+                SerialPort1.Write(data, 0, data.Length)
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical, "sendDataBytes")
             End Try

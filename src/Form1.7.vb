@@ -539,7 +539,7 @@ Partial Public Class Form1
                 SyncLock rcvQLock
                     rcvQ.Enqueue(buf)
                 End SyncLock
-                rstr = rstr & System.Text.Encoding.GetEncoding(437).GetString(buf)
+                rstr = System.Text.Encoding.GetEncoding(437).GetString(buf)
             Catch ex As Exception
                 MsgBox(ex.Message)
             End Try
@@ -592,8 +592,9 @@ Partial Public Class Form1
                 pdata = pdata.Replace("\n", Chr(10))
                 If hostif = "UART" Then
                     ' Text up to the first CR (a typed "\r") is the command and the rest is sent
-                    ' as data; without a CR, Substring throws. Example: "S0AB\rxyz" gives cmd
-                    ' "S0AB" and data "xyz".
+                    ' as data; without a CR the whole text is the command. Example: "S0AB\rxyz"
+                    ' gives cmd "S0AB" and data "xyz".
+                    If Not pdata.Contains(vbCr) Then pdata &= vbCr
                     Dim p1 As Integer = pdata.IndexOf(vbCr)
                     ' S0 command
                     cmd = pdata.Substring(0, p1)
@@ -615,6 +616,7 @@ Partial Public Class Form1
                 pdata = pdata.Replace("\n", Chr(10))
                 pdata = pdata.Replace("\0", Chr(0))
                 If hostif = "UART" Then
+                    If Not pdata.Contains(vbCr) Then pdata &= vbCr
                     Dim p1 As Integer = pdata.IndexOf(vbCr)
                     cmd = pdata.Substring(0, p1)
                     Dim p3 As Integer
@@ -636,6 +638,7 @@ Partial Public Class Form1
                 pdata = pdata.Replace("\r", Chr(13))
                 pdata = pdata.Replace("\n", Chr(10))
                 If hostif = "UART" Then
+                    If Not pdata.Contains(vbCr) Then pdata &= vbCr
                     Dim p1 As Integer = pdata.IndexOf(vbCr)
                     cmd = pdata.Substring(0, p1)
                     Dim p3 As Integer

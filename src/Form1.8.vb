@@ -573,10 +573,10 @@ Done1:
                         ' ASCII encoding gives one byte per character (others become '?'), so the
                         ' length sent with S1 equals the byte count sent with S0.
                         chunkbytesize = fileReader.Length
-                        ' A chunk grows line by line until its length is strictly between
-                        ' sfchunkmin and sfchunkmax, or the file ends. Length only grows, so once
-                        ' a chunk reaches sfchunkmax the rest of the file joins it.
-                        While Not ((chunkbytesize > sfchunkmin And chunkbytesize < sfchunkmax) Or EOF(1))
+                        ' A chunk grows line by line until its length passes sfchunkmin, reaches
+                        ' sfchunkmax, or the file ends. The line that passes sfchunkmin can take
+                        ' it over sfchunkmax.
+                        While Not (chunkbytesize > sfchunkmin Or chunkbytesize >= sfchunkmax Or EOF(1))
                             fileReader += LineInput(1)
                             fileReader += vbCrLf
                             chunkbytesize = fileReader.Length

@@ -41,6 +41,19 @@ Public Class SerialLinkTests
         SeePrompt()
     End Sub
 
+    ' Answers the program's next file dialog with path, as a person types it and clicks Open.
+    Private Sub OpenFileWhenAsked(path As String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim d = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Text = "Open")
+                               If d Is Nothing Then Return
+                               t.Stop()
+                               d.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                               CType(d.AcceptButton, Button).PerformClick()
+                           End Sub
+        t.Start()
+    End Sub
+
     <Fact>
     Public Sub ConfigureOpenOpensCom1AndTheTitleShowsIt()
         OpenCom1()
@@ -119,6 +132,12 @@ Public Class SerialLinkTests
     End Sub
 
     <Fact>
+    Public Sub SendWithS0AndNoTypedCrSendsTheLineAsACommand()
+        OpenCom1()
+        SendAndSee("S0abc")
+    End Sub
+
+    <Fact>
     Public Sub RcvBlockingAnswersErrorMatchAndTimeout()
         OpenCom1()
         Dim data As String = ""
@@ -131,6 +150,37 @@ Public Class SerialLinkTests
         f.sendCMD("I?")
         Assert.Equal(1, f.rcvBlocking(vbCrLf, 1, 2000, data))
         Assert.Equal(0, f.rcvBlocking("Accepted", 1, 300, data))
+    End Sub
+
+    <Fact>
+    Public Sub SendDataBytesSendsTheCommandAndItsData()
+        OpenCom1()
+        f.TextBox1.Clear()
+        f.sendDataBytes("S3=4", Text.Encoding.ASCII.GetBytes("abcd"))
+        SeePrompt()
+    End Sub
+
+    <Fact>
+    Public Sub SendFileTextFileEndsEachChunkOnTheLineThatPassesTheMinimum()
+        OpenCom1()
+        Dim file = IO.Path.GetTempFileName()
+        ' Six lines of 301 bytes with their CR LF: four pass the minimum of 1000, two are left.
+        IO.File.WriteAllText(file, String.Concat(Enumerable.Repeat(New String("x"c, 299) & vbCrLf, 6)))
+        f.sfrepeat = 1 : f.sfchunkmin = 1000 : f.sfchunkmax = 1200
+        f.OnToolStripMenuItem.PerformClick()  ' Help > Debug > Local Echo > On shows each S1=
+        f.TextBox1.Clear()
+        OpenFileWhenAsked(file)
+        f.TextFileToolStripMenuItem.PerformClick()
+        IO.File.Delete(file)
+        Assert.Contains("S1=1204" & vbCr, f.TextBox1.Text)
+        Assert.Contains("S1=602" & vbCr, f.TextBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub DispArrayShowsTheBytesAskedFor()
+        f.TextBox1.Clear()
+        f.dispArray(Text.Encoding.ASCII.GetBytes("0123456789ABCDEF"), 0, 16)
+        Assert.EndsWith("00000000: 30 31 32 33 34 35 36 37 38 39 41 42 43 44 45 46 0123456789ABCDEF" & vbCrLf, f.TextBox1.Text)
     End Sub
 
 End Class
