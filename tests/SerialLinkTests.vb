@@ -17,10 +17,41 @@ Public Class SerialLinkTests
 
     ' Runs the window's messages until the terminal shows text, or five seconds pass.
     Private Sub WaitForTerminal(text As String)
+        WaitUntil(Function() f.TextBox1.Text.Contains(text))
+    End Sub
+
+    ' The same, until the terminal ends in a reply's prompt, which it must.
+    Private Sub SeePrompt()
+        WaitUntil(Function() f.TextBox1.Text.EndsWith("OK" & vbCrLf & "> "))
+        Assert.EndsWith("OK" & vbCrLf & "> ", f.TextBox1.Text)
+    End Sub
+
+    Private Sub WaitUntil(done As Func(Of Boolean))
         Dim sw = Diagnostics.Stopwatch.StartNew()
-        While Not f.TextBox1.Text.Contains(text) AndAlso sw.ElapsedMilliseconds < 5000
+        While Not done() AndAlso sw.ElapsedMilliseconds < 5000
             Application.DoEvents()
         End While
+    End Sub
+
+    ' Types cmd in the terminal's box and clicks SEND; a reply must follow.
+    Private Sub SendAndSee(cmd As String)
+        f.TextBox1.Clear()
+        f.TextBox3.Text = cmd
+        f.Button1.PerformClick()
+        SeePrompt()
+    End Sub
+
+    ' Answers the program's next file dialog with path, as a person types it and clicks Open.
+    Private Sub OpenFileWhenAsked(path As String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim d = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Text = "Open")
+                               If d Is Nothing Then Return
+                               t.Stop()
+                               d.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                               CType(d.AcceptButton, Button).PerformClick()
+                           End Sub
+        t.Start()
     End Sub
 
     <Fact>
@@ -80,6 +111,76 @@ Public Class SerialLinkTests
         f.TextBox1.Clear()
         f.SoftwareResetZRToolStripMenuItem.PerformClick()
         Assert.Matches("2011-20.*" & vbCrLf & "OK" & vbCrLf & "> $", f.TextBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub BlockingSendsCancelledFromHelpDebugLeaveRepliesShowing()
+        OpenCom1()
+        ' Help > Debug > Cancel, then Status > Application (I?), which sends and waits.
+        f.CancelToolStripMenuItem.PerformClick()
+        Try
+            f.ApplicationToolStripMenuItem.PerformClick()
+            SendAndSee("C?")
+            ' The same with S0 typed as its command and data, which sends the data and waits.
+            SendAndSee("S1=3")
+            f.TextBox3.Text = "S0\rabc"
+            f.Button1.PerformClick()
+        Finally
+            f.appCancel = False
+        End Try
+        SendAndSee("C?")
+    End Sub
+
+    <Fact>
+    Public Sub SendWithS0AndNoTypedCrSendsTheLineAsACommand()
+        OpenCom1()
+        SendAndSee("S0abc")
+    End Sub
+
+    <Fact>
+    Public Sub RcvBlockingAnswersErrorMatchAndTimeout()
+        OpenCom1()
+        Dim data As String = ""
+        ' A reply holding "Error" (here the network's name) answers -1; later replies still show.
+        SendAndSee("C1=Error")
+        f.sendCMD("C?")
+        Assert.Equal(-1, f.rcvBlocking("MyNet", 1, 2000, data))
+        SendAndSee("C1=MyNet")
+        ' The reply's leading CR LF matches at its very start; nothing sent is a timeout.
+        f.sendCMD("I?")
+        Assert.Equal(1, f.rcvBlocking(vbCrLf, 1, 2000, data))
+        Assert.Equal(0, f.rcvBlocking("Accepted", 1, 300, data))
+    End Sub
+
+    <Fact>
+    Public Sub SendDataBytesSendsTheCommandAndItsData()
+        OpenCom1()
+        f.TextBox1.Clear()
+        f.sendDataBytes("S3=4", Text.Encoding.ASCII.GetBytes("abcd"))
+        SeePrompt()
+    End Sub
+
+    <Fact>
+    Public Sub SendFileTextFileEndsEachChunkOnTheLineThatPassesTheMinimum()
+        OpenCom1()
+        Dim file = IO.Path.GetTempFileName()
+        ' Six lines of 301 bytes with their CR LF: four pass the minimum of 1000, two are left.
+        IO.File.WriteAllText(file, String.Concat(Enumerable.Repeat(New String("x"c, 299) & vbCrLf, 6)))
+        f.sfrepeat = 1 : f.sfchunkmin = 1000 : f.sfchunkmax = 1200
+        f.OnToolStripMenuItem.PerformClick()  ' Help > Debug > Local Echo > On shows each S1=
+        f.TextBox1.Clear()
+        OpenFileWhenAsked(file)
+        f.TextFileToolStripMenuItem.PerformClick()
+        IO.File.Delete(file)
+        Assert.Contains("S1=1204" & vbCr, f.TextBox1.Text)
+        Assert.Contains("S1=602" & vbCr, f.TextBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub DispArrayShowsTheBytesAskedFor()
+        f.TextBox1.Clear()
+        f.dispArray(Text.Encoding.ASCII.GetBytes("0123456789ABCDEF"), 0, 16)
+        Assert.EndsWith("00000000: 30 31 32 33 34 35 36 37 38 39 41 42 43 44 45 46 0123456789ABCDEF" & vbCrLf, f.TextBox1.Text)
     End Sub
 
 End Class
