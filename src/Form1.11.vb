@@ -222,16 +222,20 @@ Partial Public Class Form1
         Dim diffTickCnt As Double = 0
         Dim fs As System.IO.BinaryWriter
         If (Not debugWiFi) Then
-            ' Through the module the buffer holds octets + 6 bytes, e.g. 518 for octets = 512. The
-            ' ReDim below sets the length to exactly rcvbufsize. rcvbufsize is a shared field, so
-            ' this also changes the size PutFile uses later.
+            ' Through the module the buffer holds octets + 6 bytes, e.g. 518 for octets = 512; over
+            ' direct sockets a full datagram, octets + 4. The ReDim below sets the length to
+            ' exactly rcvbufsize. rcvbufsize is a shared field, so this also changes the size
+            ' PutFile uses later.
             rcvbufsize = octets + 4 + 2
         Else
-            rcvbufsize = octets + 4 - 1
+            rcvbufsize = octets + 4
         End If
         ReDim rcvBuffer(rcvbufsize - 1)
 
         appCancel = False
+        ' IPAddress.Parse accepts only a literal address. A host name throws a FormatException
+        ' here, before the local file is created.
+        Dim destination As New Net.IPEndPoint(Net.IPAddress.Parse(serverAddr), Me.serverPort)
         ' FileMode.Create truncates an existing file before the request is sent. A server error or
         ' cancel still leaves that file empty or partial.
         fs = New System.IO.BinaryWriter(New System.IO.FileStream(localFile, System.IO.FileMode.Create, System.IO.FileAccess.Write, System.IO.FileShare.Read))
@@ -251,9 +255,6 @@ Partial Public Class Form1
         startTickCnt = GetTickCount()
 
 
-        ' IPAddress.Parse accepts only a literal address. A host name throws a FormatException
-        ' here, after the local file has been created.
-        Dim destination As New Net.IPEndPoint(Net.IPAddress.Parse(serverAddr), Me.serverPort)
         remote = New Net.IPEndPoint(destination.Address, destination.Port)
 
         Dim socket As Net.Sockets.Socket = Nothing
@@ -274,10 +275,11 @@ Partial Public Class Form1
         Array.Clear(rcvBuffer, 0, rcvBuffer.Length)
         iRecv = receivefromSocket(socket, rcvBuffer, remote)
 
-        ' Any reply longer than octets is treated as having two leading bytes before the TFTP
-        ' header. They are dropped so the opcode sits at index 1, and iRecv shrinks by 2. Replies
-        ' of octets bytes or fewer are left as received.
-        If (iRecv > octets) Then
+        ' Through the module, any reply longer than octets is treated as having two leading bytes
+        ' before the TFTP header. They are dropped so the opcode sits at index 1, and iRecv shrinks
+        ' by 2. Replies of octets bytes or fewer, and datagrams over direct sockets, are left as
+        ' received.
+        If (iRecv > octets) AndAlso Not debugWiFi Then
             Array.Resize(rcvBuffer3, iRecv - 2)
             Array.Copy(rcvBuffer, 2, rcvBuffer3, 0, iRecv - 2)
             Array.Clear(rcvBuffer, 0, rcvBuffer.Length)
@@ -291,7 +293,7 @@ Partial Public Class Form1
 
         Do
             If appCancel Then
-                Exit Sub
+                Exit Do
             End If
             If (rcvBuffer(1) = 5) Then    'ERROR pkt
                 If (debugWiFi) Then
@@ -396,7 +398,7 @@ Partial Public Class Form1
                 stopCnt += 1
                 Array.Clear(rcvBuffer, 0, rcvBuffer.Length)
                 iRecv = receivefromSocket(socket, rcvBuffer, remote)
-                If (iRecv > octets) Then
+                If (iRecv > octets) AndAlso Not debugWiFi Then
                     Array.Resize(rcvBuffer3, iRecv - 2)
                     Array.Copy(rcvBuffer, 2, rcvBuffer3, 0, iRecv - 2)
                     Array.Clear(rcvBuffer, 0, rcvBuffer.Length)
@@ -411,7 +413,7 @@ Partial Public Class Form1
             stopCnt += 1
             Array.Clear(rcvBuffer, 0, rcvBuffer.Length)
             iRecv = receivefromSocket(socket, rcvBuffer, remote)
-            If (iRecv > octets) Then
+            If (iRecv > octets) AndAlso Not debugWiFi Then
                 Array.Resize(rcvBuffer3, iRecv - 2)
                 Array.Copy(rcvBuffer, 2, rcvBuffer3, 0, iRecv - 2)
                 Array.Clear(rcvBuffer, 0, rcvBuffer.Length)
@@ -457,6 +459,7 @@ skip:
         maxRetries = 0
 
         appCancel = False
+        destination = New Net.IPEndPoint(Net.IPAddress.Parse(serverAddr), Me.serverPort)
         ' FileMode.Open throws if the file is missing, before any socket is opened.
         fs = New System.IO.BinaryReader(New System.IO.FileStream(localFile, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite))
 
@@ -473,7 +476,6 @@ skip:
         startTickCnt = GetTickCount()
 
 
-        destination = New Net.IPEndPoint(Net.IPAddress.Parse(serverAddr), Me.serverPort)
         remote = New Net.IPEndPoint(destination.Address, destination.Port)
 
         Dim socket As Net.Sockets.Socket = Nothing
@@ -497,7 +499,7 @@ skip:
         destination.Port = remote.Port
         Do
             If appCancel Then
-                Exit Sub
+                Exit Do
             End If
             If (rcvBuffer(1) = 5) Then    'ERROR pkt
                 If (debugWiFi) Then
@@ -512,9 +514,9 @@ skip:
             ' Block number, big-endian from bytes 2-3. It is read from every packet but only acted
             ' on when the opcode is 4.
             pageNr = (rcvBuffer(2) * 256 And 65280) + rcvBuffer(3)
-            ' The first ACK after the write request is block 0. It matches lastPageNr = 0 and
-            ' sends block 1.
-            If (rcvBuffer(1) = 4 And pageNr = lastPageNr) Then 'ACK pkt
+            ' The first ACK after the write request is block 0, or an option acknowledgement (OACK)
+            ' when the server takes the blksize option. It matches lastPageNr = 0 and sends block 1.
+            If ((rcvBuffer(1) = 4 And pageNr = lastPageNr) Or (rcvBuffer(1) = 6 And lastPageNr = 0)) Then 'ACK pkt
                 ' ackRecv limits retryCnt to one increment per run of duplicate ACKs; a matching
                 ' ACK clears it.
                 If (ackRecv) Then

@@ -1,3 +1,9 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+Imports System.Threading.Tasks
+
 Public Class DialogToolsTests
 
     Private ReadOnly f As Form1 = CalleTec.My.MyProject.Forms.Form1
@@ -79,6 +85,78 @@ Public Class DialogToolsTests
         End Try
         Assert.Equal("pinghost 0 0", shown)
         Assert.Equal({"otherhost", "4", "100"}, {f.pingTarget, f.pingRepeat, f.pingDelay})
+    End Sub
+
+    ' Runs TFTP Get or Put from its menu item over this PC's own sockets (debugWiFi), with a
+    ' server on the loopback address: peer takes the request and answers from a port of its own,
+    ' as a TFTP server does. The local file is fileName in the test's folder.
+    Private Sub TftpTransfer(item As ToolStripMenuItem, fileName As String, peer As Action(Of UdpClient, IPEndPoint))
+        Dim listener As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0)), transfer As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+        listener.Client.ReceiveTimeout = 5000 : transfer.Client.ReceiveTimeout = 5000
+        Dim server = Task.Run(Sub()
+                                  Dim client As IPEndPoint = Nothing
+                                  listener.Receive(client)
+                                  peer(transfer, client)
+                              End Sub)
+        Dim hostif = f.hostif
+        f.hostif = "" : f.debugWiFi = True
+        f.serverAddr = "127.0.0.1" : f.serverPort = CType(listener.Client.LocalEndPoint, IPEndPoint).Port
+        f.localPath = AppDomain.CurrentDomain.BaseDirectory : f.localFile = fileName : f.remoteFile = "remote.bin"
+        Try
+            item.PerformClick()
+            server.Wait()
+        Finally
+            f.hostif = hostif : f.debugWiFi = False : f.appCancel = False
+            listener.Close() : transfer.Close()
+        End Try
+    End Sub
+
+    ' A TFTP data packet: block blk of data, octets bytes a block.
+    Private Function DataBlock(data As Byte(), blk As Integer) As Byte()
+        Return New Byte() {0, 3, 0, CByte(blk)}.Concat(data.Skip((blk - 1) * f.octets).Take(f.octets)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub TftpPutToAServerThatTakesTheBlockSizeSendsTheFile()
+        Dim data = Enumerable.Range(0, 100).Select(Function(i) CByte(i)).ToArray(), got As Byte() = Nothing
+        File.WriteAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tftp-put.bin"), data)
+        TftpTransfer(f.PutToolStripMenuItem, "tftp-put.bin", Sub(peer, client)
+                                                                 ' The option acknowledgement (OACK) of blksize.
+                                                                 Dim oack = Encoding.ASCII.GetBytes(ChrW(0) & ChrW(6) & "blksize" & ChrW(0) & f.octets & ChrW(0))
+                                                                 peer.Send(oack, oack.Length, client)
+                                                                 got = peer.Receive(client)
+                                                                 peer.Send(New Byte() {0, 4, 0, 1}, 4, client)
+                                                             End Sub)
+        Assert.Equal(New Byte() {0, 3, 0, 1}.Concat(data), got)
+    End Sub
+
+    <Fact>
+    Public Sub TftpGetOfAFullBlockAndALastOneWritesBoth()
+        Dim data = Enumerable.Range(0, f.octets + 10).Select(Function(i) CByte(i Mod 251)).ToArray()
+        TftpTransfer(f.GetToolStripMenuItem, "tftp-get.bin", Sub(peer, client)
+                                                                 For blk = 1 To 2
+                                                                     peer.Send(DataBlock(data, blk), DataBlock(data, blk).Length, client)
+                                                                     peer.Receive(client)
+                                                                 Next
+                                                             End Sub)
+        Assert.Equal(data, File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tftp-get.bin")))
+    End Sub
+
+    <Fact>
+    Public Sub TftpGetCancelledFromHelpDebugKeepsWhatCameAndReleasesTheFile()
+        Dim data = New Byte(2 * f.octets - 1) {}
+        ' Help > Debug > Cancel, clicked after the first block on this thread, where the transfer
+        ' runs the window's messages: ui's handle is made here.
+        Dim ui As New Control, h = ui.Handle
+        TftpTransfer(f.GetToolStripMenuItem, "tftp-cancel.bin", Sub(peer, client)
+                                                                    peer.Send(DataBlock(data, 1), DataBlock(data, 1).Length, client)
+                                                                    peer.Receive(client)
+                                                                    ui.BeginInvoke(New MethodInvoker(AddressOf f.CancelToolStripMenuItem.PerformClick))
+                                                                    peer.Send(DataBlock(data, 2), DataBlock(data, 2).Length, client)
+                                                                End Sub)
+        Using s As New FileStream(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tftp-cancel.bin"), FileMode.Open, FileAccess.Write, FileShare.None)
+            Assert.Equal(CLng(f.octets), s.Length)
+        End Using
     End Sub
 
 End Class
