@@ -112,6 +112,7 @@ Partial Public Class Form1
                 bindSocket(listenerSocket, remoteEndPoint)
             Catch ex As Exception
                 MsgBox(vbNewLine & wsAppString & "Bind error: " & ex.Message.ToString & " " & remoteEndPoint.Address.ToString() & ":" & remoteEndPoint.Port, MsgBoxStyle.Critical)
+                closeSocket(listenerSocket)
                 Exit Sub
             End Try
 
@@ -122,6 +123,7 @@ Partial Public Class Form1
             listenSocket(listenerSocket, wsBacklog)
         Catch ex As Exception
             MsgBox(vbNewLine & wsAppString & "Listen error: " & ex.Message.ToString, MsgBoxStyle.Critical)
+            closeSocket(listenerSocket)
             Exit Sub
         End Try
         ' The flag is cleared around these prints and restored afterwards, so the prints always
@@ -150,9 +152,11 @@ Partial Public Class Form1
                         ' could take up to 30 s.
                         rtv2 = rcvBlocking(acceptReceivedStr, 2, 30000, rth)
                         If DoStop = True Then
+                            closeSocket(listenerSocket)
                             Exit Sub
                         End If
                         If appCancel Then
+                            closeSocket(listenerSocket)
                             Exit Sub
                         End If
                         ' DoEvents lets the Stop and Cancel menu handlers run during this loop.
@@ -209,6 +213,7 @@ Partial Public Class Form1
 
             Dim acceptedSocket As Socket = Nothing
             If appCancel Then
+                closeSocket(listenerSocket)
                 Exit Sub
             End If
             acceptedSocket = acceptSocket(listenerSocket)
@@ -218,7 +223,8 @@ Partial Public Class Form1
                 Exit While
             End If
             If Not debugWiFi AndAlso (remoteEPaddr = "0.0.0.0" Or remoteEPport = 0) Then
-
+                ' A connection from an unknown peer is not served; it is closed as a served one is.
+                closeSocketHandle()
             Else
                 If debugWiFi Then
                     printText(vbNewLine & wsAppString.ToString + "Servering page to " & acceptedSocket.RemoteEndPoint.ToString & vbNewLine)
@@ -289,11 +295,13 @@ Partial Public Class Form1
     End Sub
 
     Private Sub WindowsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles WindowsToolStripMenuItem.Click
+        debugWiFi = True
         WindowsToolStripMenuItem.Checked = debugWiFi
         ESWiFiToolStripMenuItem.Checked = Not debugWiFi
     End Sub
 
     Private Sub ESWiFiToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ESWiFiToolStripMenuItem.Click
+        debugWiFi = False
         WindowsToolStripMenuItem.Checked = debugWiFi
         ESWiFiToolStripMenuItem.Checked = Not debugWiFi
     End Sub

@@ -447,7 +447,7 @@ Partial Public Class Form1
             ' gives i = 13 and sRequest = "GET /a/b.htm".
             sRequest = sResponse.Substring(0, i - 1)
 
-            sRequest.Replace("\\", "/")
+            sRequest = sRequest.Replace("\", "/")
 
             'If we dont find a dot (.) then we end the URL with a slash (/).
             'This will cause the default page to be displayed.
@@ -649,7 +649,7 @@ Partial Public Class Form1
                     Return "image/gif"
 
                 Case "css"
-                    Return "text/html"
+                    Return "text/css"
 
                 Case "php"
                     Return "text/html"
@@ -658,7 +658,7 @@ Partial Public Class Form1
                     Return "text/html"
 
                 Case "png"
-                    Return "image/gif"
+                    Return "image/png"
 
                 Case "ico"
                     Return "image/gif"

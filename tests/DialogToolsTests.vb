@@ -159,4 +159,42 @@ Public Class DialogToolsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub WebServerSendsAStylesheetAsCss()
+        Dim root = AppDomain.CurrentDomain.BaseDirectory, probe As New TcpListener(IPAddress.Loopback, 0)
+        File.WriteAllText(Path.Combine(root, "style.css"), "p { color: red }")
+        probe.Start() : f.webServerPort = CType(probe.LocalEndpoint, IPEndPoint).Port : probe.Stop()
+        f.debugWiFi = True : f.webServerAddr = "127.0.0.1" : f.webServerRoot = root
+        ' A browser asks for the stylesheet once the server listens; then DoStop is set, as Web
+        ' Server > Stop does, and one more connection lets a waiting accept see it.
+        Dim browser = Task.Run(Function()
+                                   Using c As New TcpClient()
+                                       Dim wait = Diagnostics.Stopwatch.StartNew()
+                                       While Not c.Connected AndAlso wait.ElapsedMilliseconds < 5000
+                                           Try
+                                               c.Connect(IPAddress.Loopback, f.webServerPort)
+                                           Catch ex As SocketException
+                                               Threading.Thread.Sleep(50)
+                                           End Try
+                                       End While
+                                       Dim req = Encoding.ASCII.GetBytes("GET /style.css HTTP/1.1" & vbCrLf & "Host: localhost" & vbCrLf & vbCrLf)
+                                       c.GetStream().Write(req, 0, req.Length)
+                                       Dim reply = New StreamReader(c.GetStream(), Encoding.ASCII).ReadToEnd()
+                                       f.DoStop = True
+                                       Try
+                                           Call New TcpClient("127.0.0.1", f.webServerPort).Close()
+                                       Catch ex As SocketException
+                                           ' The server saw Stop before it waited again.
+                                       End Try
+                                       Return reply
+                                   End Using
+                               End Function)
+        Try
+            f.StartToolStripMenuItem1.PerformClick()
+        Finally
+            f.debugWiFi = False
+        End Try
+        Assert.Contains("Content-Type: text/css" & vbCrLf, browser.Result)
+    End Sub
+
 End Class
