@@ -269,12 +269,14 @@ Partial Public Class Form1
         tempFN = ""
         del = ""
         fa = 0
+        ' nob is a field; the progress count starts again for each flash.
+        nob = 0
         dd = ""
 
         printText(vbCrLf & "Updating Firmware:" & vbCrLf & vbCrLf)
         ' rev keeps the caller's value before rtn is reused for the detection result. ncp_gen = 1
-        ' picks the 4390x variant without asking the user.
-        If rtn = "43903" Then
+        ' picks the 4390x variant, 43903 or 43907, without asking the user.
+        If rtn = "43903" Or rtn = "43907" Then
             ncp_gen = 1
             rev = rtn
         End If
@@ -357,6 +359,7 @@ Partial Public Class Form1
 
             If result = Windows.Forms.DialogResult.OK And ofd1.FileName <> String.Empty Then
                 line = ofd1.FileName
+                fa = CInt(My.Computer.FileSystem.GetFileInfo(line).Length)
                 line = line.Replace("\", "/")
 
                 printText("File: " & line & vbCrLf)
@@ -432,6 +435,9 @@ Partial Public Class Form1
                     p.Start()
 
                     If jtag <> "ST-Link" Then
+                        ' stdout is drained as it comes, so OpenOCD cannot block on a full stdout
+                        ' pipe.
+                        p.BeginOutputReadLine()
                         Using s As System.IO.StreamReader = p.StandardError
                             Do Until s.EndOfStream
                                 tline = s.ReadLine()
@@ -442,9 +448,8 @@ Partial Public Class Form1
                                         If nob = 0 Then
                                             printText(vbCrLf)
                                         End If
-                                        ' nob is a field that this method never clears, so the
-                                        ' running total carries over from earlier calls. It is
-                                        ' printed against fa, which stays 0 here.
+                                        ' The running total is printed against fa, the file's
+                                        ' length.
                                         nob = nob + Convert.ToInt32(tline.Substring(11, 5))
                                         printText(nob & " of " & fa & vbCrLf)
                                     End If
@@ -564,6 +569,8 @@ Partial Public Class Form1
             p.StartInfo.WorkingDirectory = "."
             p.Start()
             If jtag <> "ST-Link" Then
+                ' stdout is drained as it comes, so OpenOCD cannot block on a full stdout pipe.
+                p.BeginOutputReadLine()
                 Using s As System.IO.StreamReader = p.StandardError
                     ' Reading all of stderr before WaitForExit lets the process drain its pipe and
                     ' exit instead of blocking on a full buffer.

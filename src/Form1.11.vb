@@ -78,6 +78,8 @@ Partial Public Class Form1
 
             Openocd.Start()
             If (jtag <> "ST-Link") Then
+                ' stdout is drained as it comes, so OpenOCD cannot block on a full stdout pipe.
+                Openocd.BeginOutputReadLine()
                 ' stderr is read to the end before WaitForExit so the child cannot block on a full
                 ' stderr pipe while this thread waits.
                 Using stderr_reader As System.IO.StreamReader = Openocd.StandardError

@@ -413,9 +413,9 @@ Partial Public Class Form1
 
 
                 ocdArgs += " -f "
-                ' The jtag value is appended as given, so it must match a config file name in that
-                ' directory.
-                ocdArgs += "./download/Tools/OpenOCD" + OPENOCD_SW_VER + "/" + jtag
+                ' ".cfg" is appended only when the jtag value doesn't already hold it, as detection
+                ' does, so both forms name a config file in that directory.
+                ocdArgs += "./download/Tools/OpenOCD" + OPENOCD_SW_VER + "/" + jtag + If(jtag.Contains(".cfg"), "", ".cfg")
 
                 ocdArgs += " -f "
                 ocdArgs += "./download/Tools/OpenOCD" + OPENOCD_SW_VER + "/" + cfg_prefix + ".cfg"
@@ -423,14 +423,16 @@ Partial Public Class Form1
                 ocdArgs += " -f "
                 ocdArgs += "./download/Tools/OpenOCD" + OPENOCD_SW_VER + "/" + cfg_prefix + "-flash-app.cfg"
 
+                ' OpenOCD runs -c commands in the order given: init first, so the target is ready
+                ' for the verify, and shutdown last so the process exits and WaitForExit returns.
+                ocdArgs += " -c init"
+
                 ocdArgs += " -c "
                 ' The doubled quotes make the whole verify command, with its path, address and
-                ' "bin" type, a single -c argument.
+                ' "bin" type, a single -c argument, as they do for "reset run".
                 ocdArgs += """verify_image_checksum " + fpath.Replace("\", "/") + " " + my_app_addr + " bin"""
 
-                ' OpenOCD runs -c commands in the order given, finishing with shutdown so the
-                ' process exits and WaitForExit returns.
-                ocdArgs += " -c init -c reset run -c shutdown"
+                ocdArgs += " -c ""reset run"" -c shutdown"
 
                 tmp = CrLf & "Verifying..."
                 printText(tmp)
@@ -456,6 +458,8 @@ Partial Public Class Form1
                     p.StartInfo.WorkingDirectory = "."
 
                     p.Start()
+                    ' stdout is drained as it comes, so OpenOCD cannot block on a full stdout pipe.
+                    p.BeginOutputReadLine()
                     ' Stderr is read to the end before WaitForExit. Waiting first could stall if
                     ' OpenOCD fills the stderr pipe while nobody reads it.
                     Dim sr As StreamReader = p.StandardError
