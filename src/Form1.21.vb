@@ -148,6 +148,12 @@ Partial Public Class Form1
         If bin Is Nothing Then
             Exit Sub
         End If
+        ' An unknown revision leaves the slot sizes at 0, so no certificate or key slot can be
+        ' filled.
+        If rootCAsize = 0 And (AWSCertsToolStripMenuItem1.Checked Or SSLCertKey0ToolStripMenuItem.Checked Or SSLCertKey1ToolStripMenuItem.Checked) Then
+            printText("Unknown revision: the certificate and key slots can't be filled." & vbCrLf)
+            Exit Sub
+        End If
 
         'Do root, cert, key
         If AWSCertsToolStripMenuItem1.Checked = True Then
@@ -170,11 +176,11 @@ Partial Public Class Form1
                     readfile_fd.Close()
                     ' Clearing first pads a short file with zeros up to the slot length. A file
                     ' longer than the slot buffer makes Array.Copy throw.
-                    Array.Clear(MFGinfo, 0, rootCAsize - 1)
+                    Array.Clear(MFGinfo, 0, rootCAsize)
                     Array.Copy(filebytes_rootCA, 0, MFGinfo, 0, readfile_len)
-                    ' Only rootCAsize - 1 bytes are copied, so the last byte of the slot keeps its
-                    ' value from the image. The same count pattern is used for every slot below.
-                    Array.Copy(MFGinfo, 0, bin, zero, rootCAsize - 1)
+                    ' The whole slot is written, rootCAsize bytes, so no byte of the slot keeps its
+                    ' value from the image. Every slot below is written whole the same way.
+                    Array.Copy(MFGinfo, 0, bin, zero, rootCAsize)
                 End If
             Finally
                 If Not readrootfile Is Nothing Then
@@ -199,10 +205,10 @@ Partial Public Class Form1
                     filebytes_certificate = readfile_br.ReadBytes(readfile_len)
                     readfile_br.Close()
                     readfile_fd.Close()
-                    Array.Clear(CK01info, 0, certificatesize - 1)
+                    Array.Clear(CK01info, 0, certificatesize)
                     Array.Copy(filebytes_certificate, 0, CK01info, 0, readfile_len)
                     ' The certificate follows the root CA directly, at zero + rootCAsize.
-                    Array.Copy(CK01info, 0, bin, zero + rootCAsize, certificatesize - 1)
+                    Array.Copy(CK01info, 0, bin, zero + rootCAsize, certificatesize)
                 End If
             Finally
                 If Not readcertfile Is Nothing Then
@@ -227,10 +233,10 @@ Partial Public Class Form1
                     filebytes_key = readfile_br.ReadBytes(readfile_len)
                     readfile_br.Close()
                     readfile_fd.Close()
-                    Array.Clear(CK02info, 0, keysize - 1)
+                    Array.Clear(CK02info, 0, keysize)
                     Array.Copy(filebytes_key, 0, CK02info, 0, readfile_len)
                     ' The key follows the certificate, at zero + rootCAsize + certificatesize.
-                    Array.Copy(CK02info, 0, bin, zero + (rootCAsize + certificatesize), keysize - 1)
+                    Array.Copy(CK02info, 0, bin, zero + (rootCAsize + certificatesize), keysize)
                 End If
             Finally
                 If Not readkeyfile Is Nothing Then
@@ -260,7 +266,7 @@ Partial Public Class Form1
                     readfile_fd.Close()
                     ' The image slot is a 2-byte length at iconpageaddr followed by data at
                     ' iconpageaddr + 2. The icon length comes after it at iconpageaddr + 4098.
-                    Array.Clear(icodata, 0, 4095)
+                    Array.Clear(icodata, 0, 4096)
                     ' The length is stored low byte first. For example, 3000 (&HBB8) is stored as
                     ' B8 0B. Only the low 16 bits are kept, but a file over 4096 bytes already
                     ' fails the copy into icodata.
@@ -269,7 +275,7 @@ Partial Public Class Form1
                     ' A file longer than 4096 bytes makes this copy throw, and bin is not changed.
                     Array.Copy(filebytes_icondata, 0, icodata, 0, readfile_len)
                     Array.Copy(xferlen, 0, bin, (iconpageaddr + 0), 2)
-                    Array.Copy(icodata, 0, bin, (iconpageaddr + 2), 4095)
+                    Array.Copy(icodata, 0, bin, (iconpageaddr + 2), 4096)
                 End If
             Finally
                 If Not readicofile Is Nothing Then
@@ -332,9 +338,9 @@ Partial Public Class Form1
                     readfile_br.Close()
                     readfile_fd.Close()
                     ' The clear-then-copy gives zero padding up to rootCAsize.
-                    Array.Clear(rootCA, 0, rootCAsize - 1)
+                    Array.Clear(rootCA, 0, rootCAsize)
                     Array.Copy(filebytes_rootCA, 0, rootCA, 0, readfile_len)
-                    Array.Copy(rootCA, 0, bin, ck2page, rootCAsize - 1)
+                    Array.Copy(rootCA, 0, bin, ck2page, rootCAsize)
                 End If
             Finally
                 If Not readRfile Is Nothing Then
@@ -359,9 +365,9 @@ Partial Public Class Form1
                     filebytes_certificate = readfile_br.ReadBytes(readfile_len)
                     readfile_br.Close()
                     readfile_fd.Close()
-                    Array.Clear(certificate, 0, certificatesize - 1)
+                    Array.Clear(certificate, 0, certificatesize)
                     Array.Copy(filebytes_certificate, 0, certificate, 0, readfile_len)
-                    Array.Copy(certificate, 0, bin, (mfgpage + 0), certificatesize - 1)
+                    Array.Copy(certificate, 0, bin, (mfgpage + 0), certificatesize)
                 End If
             Finally
                 If Not readDPCfile Is Nothing Then
@@ -386,10 +392,10 @@ Partial Public Class Form1
                     filebytes_key = readfile_br.ReadBytes(readfile_len)
                     readfile_br.Close()
                     readfile_fd.Close()
-                    Array.Clear(key, 0, keysize - 1)
+                    Array.Clear(key, 0, keysize)
                     Array.Copy(filebytes_key, 0, key, 0, readfile_len)
                     ' The key follows the set 0 certificate, at mfgpage + certificatesize.
-                    Array.Copy(key, 0, bin, (mfgpage + certificatesize), keysize - 1)
+                    Array.Copy(key, 0, bin, (mfgpage + certificatesize), keysize)
                 End If
             Finally
                 If Not readDPKfile Is Nothing Then
@@ -421,11 +427,11 @@ Partial Public Class Form1
                     filebytes_rootCA = readfile_br.ReadBytes(readfile_len)
                     readfile_br.Close()
                     readfile_fd.Close()
-                    Array.Clear(rootCA_new, 0, rootCAsize - 1)
+                    Array.Clear(rootCA_new, 0, rootCAsize)
                     Array.Copy(filebytes_rootCA, 0, rootCA_new, 0, readfile_len)
                     ' The second root CA starts one rootCAsize after ck2page, directly after the
                     ' set 0 root CA.
-                    Array.Copy(rootCA_new, 0, bin, (ck2page + rootCAsize), rootCAsize - 1)
+                    Array.Copy(rootCA_new, 0, bin, (ck2page + rootCAsize), rootCAsize)
                 End If
             Finally
                 If Not readMRfile Is Nothing Then
@@ -450,9 +456,9 @@ Partial Public Class Form1
                     filebytes_certificate = readfile_br.ReadBytes(readfile_len)
                     readfile_br.Close()
                     readfile_fd.Close()
-                    Array.Clear(certificate_new, 0, certificatesize - 1)
+                    Array.Clear(certificate_new, 0, certificatesize)
                     Array.Copy(filebytes_certificate, 0, certificate_new, 0, readfile_len)
-                    Array.Copy(certificate_new, 0, bin, (mfgpage + certificatesize + keysize), certificatesize - 1)
+                    Array.Copy(certificate_new, 0, bin, (mfgpage + certificatesize + keysize), certificatesize)
                 End If
             Finally
                 If Not readMRCfile Is Nothing Then
@@ -479,11 +485,11 @@ Partial Public Class Form1
                     readfile_fd.Close()
                     ' The set 0 key buffer is reused here. Clearing it first keeps the set 0 key
                     ' bytes from showing through when the set 1 key file is shorter.
-                    Array.Clear(key, 0, keysize - 1)
+                    Array.Clear(key, 0, keysize)
                     Array.Copy(filebytes_key, 0, key, 0, readfile_len)
                     ' For revision 0 this is mfgpage + &H2800: two certificates and one key before
                     ' it.
-                    Array.Copy(key, 0, bin, (mfgpage + certificatesize + keysize + certificatesize), keysize - 1)
+                    Array.Copy(key, 0, bin, (mfgpage + certificatesize + keysize + certificatesize), keysize)
                 End If
             Finally
                 If Not readMRKfile Is Nothing Then
