@@ -185,10 +185,10 @@ Partial Public Class Form1
                             displayText(buff.Substring(buffpktsize, 4))              '  terminate with newline
                             ' adjust pointers/queue
                             If buff.Length > (buffpktsize + 4) Then
-                                rsize = buff.Length - (buffpktsize + 3)
-                                Array.Copy(serBuff, 0, serBuff, buffpktsize + 4, rsize)         ' shift rest of buffer
+                                rsize = buff.Length - (buffpktsize + 4)
+                                Array.Copy(serBuff, buffpktsize + 4, serBuff, 0, rsize)         ' shift rest of buffer
                                 buff = buff.Substring(buffpktsize + 4)              '  any unparsed things
-                                buffpktsize = rsize
+                                bwp = rsize                 ' new channel pointer
                             Else
                                 rsize = 0                   ' other wise it's 0
                                 bwp = rsize                 ' new channel pointer
@@ -494,7 +494,8 @@ Partial Public Class Form1
             Array.Copy(pingData, 0, ipPayload, 8, pingLen)
             ' checksum
             For c = 0 To ipPayload.Length - 1 Step 2
-                t = t + (ipPayload(c) * 256) + ipPayload(c + 1)
+                ' An odd last byte is the high byte of a word padded with zero.
+                t = t + (ipPayload(c) * 256) + If(c + 1 < ipPayload.Length, ipPayload(c + 1), 0)
             Next
             ' Folds the carry into the low 16 bits once, then takes the ones' complement. For
             ' example, t = &H12345 gives &H2345 + &H1 = &H2346, so cks = &HDCB9.

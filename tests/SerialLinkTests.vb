@@ -82,4 +82,30 @@ Public Class SerialLinkTests
         Assert.Matches("2011-20.*" & vbCrLf & "OK" & vbCrLf & "> $", f.TextBox1.Text)
     End Sub
 
+    <Fact>
+    Public Sub RawReceiveShowsAFrameThatEndsInTheReadAfterTheFrameBeforeIt()
+        OpenCom1()
+        f.TextBox1.Clear()
+        ' Send/Receive > Receive Raw Data > Start runs this on a worker of its own; Stop ends it.
+        Dim rx = Threading.Tasks.Task.Run(Sub() f.rawServer())
+        WaitForTerminal("OK" & vbCrLf & "> ")
+        ' The port's reads: a whole frame and the start of the next, then the rest of that one.
+        SyncLock f.rcvQLock
+            f.rcvQ.Enqueue(Text.Encoding.ASCII.GetBytes("abcdefghijklmn" & vbCrLf & "> ABCDEFG"))
+            f.rcvQ.Enqueue(Text.Encoding.ASCII.GetBytes("HIJKLMN" & vbCrLf & "> "))
+        End SyncLock
+        WaitForTerminal("4142434445464748494A4B4C4D4E0D0A3E20")
+        f.StopToolStripMenuItem2.PerformClick()
+        While Not rx.IsCompleted
+            Application.DoEvents()
+        End While
+        Assert.Contains("4142434445464748494A4B4C4D4E0D0A3E20", f.TextBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub EtherFrameOfAnOddPingLengthChecksumsItsLastByteAsAPaddedWord()
+        Dim frame = f.createEtherFrame({192, 168, 1, 2}, {0, 0, 0, 0, 0, 1}, {192, 168, 1, 3}, {0, 0, 0, 0, 0, 2}, 33)
+        Assert.Equal({75, &HE6, &HF0}, {frame.Length, frame(36), frame(37)})
+    End Sub
+
 End Class
