@@ -158,7 +158,7 @@ Partial Public Class Form1
         Dim buf(2926) As Byte
         Dim i As Integer
         Dim bufIdx As Integer = 0
-        Dim chksum As Short = 0
+        Dim chksum As Integer = 0
         Dim chksumbyte() As Byte
         Dim rcvStr As String
         Dim tmp As Byte
@@ -260,15 +260,19 @@ Partial Public Class Form1
         Dim str As String = ""
         Dim len As Integer
         Dim i As Integer
-        len = (msg(1) << 0) + msg(2)
+        len = (CInt(msg(1)) << 8) + msg(2)
         str += "len = " + Hex(len) + "(" + CStr(len) + ")" + vbCrLf
         str += "cmd = " + Chr(msg(3)) + Chr(msg(4)) + vbCrLf
 
         For i = 2 To len - 4
             If msg(3 + i) = &H7D Then
+                ' An escape pair shows as the one byte it stands for.
                 If msg(4 + i) = &H5D Then
                     str += "}"
+                ElseIf msg(4 + i) = &H5E Then
+                    str += "~"
                 End If
+                i += 1
             ElseIf msg(3 + i) = &H7E Then
                 If msg(4 + i) = &H5E Then
                     str += "}"
@@ -450,8 +454,8 @@ Partial Public Class Form1
         End If
         ' Bits over milliseconds gives kbit/s. For example, 1000 packets of 1460 bytes in 10000 ms
         ' give 1168.000.
-        thrput = (sendCnt * cssz * 8) / ((GetTickCount() - start_t))
-        displayText(vbCrLf & "Total Time: " + Format((GetTickCount() - start_t), "000000000") + "  Total Packets: " + Format(sendCnt, "0,000,000") + " " + vbCrLf + "Total Bytes: " + Format((sendCnt * cssz / 1024), "0") + "Kbytes Bit Rate: " + Format(thrput, "0.000") + "Kbit" + vbCrLf)
+        thrput = (CDbl(sendCnt) * cssz * 8) / ((GetTickCount() - start_t))
+        displayText(vbCrLf & "Total Time: " + Format((GetTickCount() - start_t), "000000000") + "  Total Packets: " + Format(sendCnt, "0,000,000") + " " + vbCrLf + "Total Bytes: " + Format((CDbl(sendCnt) * cssz / 1024), "0") + "Kbytes Bit Rate: " + Format(thrput, "0.000") + "Kbit" + vbCrLf)
 
         csFlag = False
         ' Cleared so the next run does not stop at once.

@@ -19,4 +19,20 @@ Public Module Modal
         WhileShown(dlg, act, AddressOf item.PerformClick)
     End Sub
 
+    ' Runs act and closes each message box it shows (under Mono a form of type MessageBoxForm).
+    Public Sub ClosingMessageBoxes(act As Action)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(fm) fm.GetType().Name = "MessageBoxForm").ToArray()
+                                   box.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            act()
+        Finally
+            t.Dispose()
+        End Try
+    End Sub
+
 End Module
