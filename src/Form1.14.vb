@@ -371,7 +371,7 @@ Partial Public Class Form1
         ' writeData never throws. It returns False when the handle is invalid, when the stream
         ' cannot write, or when Write fails.
         If (Not hidHandle.IsInvalid) Then
-            If (fileStreamdevicedata.CanWrite) Then
+            If (fileStreamdevicedata IsNot Nothing AndAlso fileStreamdevicedata.CanWrite) Then
                 Try
                     fileStreamdevicedata.Write(outputBuffer, offset, length)
                     success = True
@@ -388,7 +388,7 @@ Partial Public Class Form1
         Return success
     End Function
 
-    Public Function readData(ByVal inputBuffer() As Byte, ByRef length As Integer) As Boolean
+    Public Function readData(ByRef inputBuffer() As Byte, ByRef length As Integer) As Boolean
         Dim offset As Int32
         offset = 0
         Dim remaining As Int32
@@ -412,7 +412,17 @@ Partial Public Class Form1
                 ' Reading stops once length bytes have arrived or at the first zero-byte Read. In
                 ' both cases success becomes True, and length is not reassigned.
                 While (remaining > 0)
-                    bytesRead = fileStreamdevicedata.Read(inputBuffer, offset, remaining)
+                    ' Each Read is waited for no longer than the timer's interval. A device that
+                    ' stops answering is then closed, as when the stream cannot read, and the
+                    ' form goes on.
+                    Dim pending As IAsyncResult = fileStreamdevicedata.BeginRead(inputBuffer, offset, remaining, Nothing, Nothing)
+                    If Not pending.AsyncWaitHandle.WaitOne(CInt(tmrReadTimeout.Interval)) Then
+                        tmrReadTimeout.Stop()
+                        CloseCommunications()
+                        printText("The attempt to read an Input report has timed out." + vbCrLf)
+                        Return False
+                    End If
+                    bytesRead = fileStreamdevicedata.EndRead(pending)
                     If bytesRead = 0 Then
                         Exit While
                     End If
@@ -420,8 +430,8 @@ Partial Public Class Form1
                     remaining -= bytesRead
                 End While
 
-                ' The timer is stopped only on the normal path. After an exception it keeps
-                ' running until OnReadTimeout stops it.
+                ' The timer is stopped on the normal and timed-out paths. After an exception it
+                ' keeps running until OnReadTimeout stops it.
                 tmrReadTimeout.Stop() ''turn off timer
 
                 success = True
@@ -485,6 +495,8 @@ Partial Public Class Form1
             tmrReadTimeout.SynchronizingObject = Me
             Me.tmrReadTimeout.Stop()
 
+            ' A device already open is closed first, so its handle and stream are not left open.
+            CloseCommunications()
             ' The Boolean result is ignored; later code relies on myDeviceDetected and devFound
             ' instead.
             FindTheHid()
@@ -704,7 +716,8 @@ Partial Public Class Form1
         ' is closed and must be reopened before the device can be reached again.
         If (parsedData.Contains("-M3G-")) Then
             sendCMD("ZU")
-            SerialPort1.DiscardInBuffer()
+            ' Over HID the serial port may be closed, and a closed port can't be discarded.
+            If SerialPort1.IsOpen Then SerialPort1.DiscardInBuffer()
             SerialPort1.Close()
         Else
             displayText("ZU Command not supported on connect device!" & vbCrLf)
@@ -883,9 +896,13 @@ Partial Public Class Form1
                 MsgBox("No HID device selected!", MsgBoxStyle.Critical, "HID")
                 Return
             End If
+            ' Non-numeric text is refused before R2 is sent, and both timeouts stay unchanged.
+            If Not IsNumeric(ToolStripTextBox9.Text) Then
+                MsgBox("Timeout must be a number!", MsgBoxStyle.Critical, "Timeout")
+                Return
+            End If
             sendCMDBlocking("R2=" + ToolStripTextBox9.Text, cmdTimeout)
-            ' CInt runs after R2 has been sent. Non-numeric text throws InvalidCastException here
-            ' and leaves both timeouts unchanged, and fractional text is rounded.
+            ' Fractional text is rounded.
             rcvTimeout = CInt(ToolStripTextBox9.Text)
             ' The command timeout is always 500 more than the receive timeout; for example, 3000
             ' gives 3500.

@@ -31,10 +31,19 @@ Partial Public Class Form1
             End If
         End If
 
-        ' Only the first byte, &H11, is written.
+        ' Over UART only the first byte, &H11, is written; SPI sends the pair, HID a report.
         Unblk()
         ' Send 'quit direct access' command byte and return.  No need to wait.
-        SerialPort1.Write(nlbuf, 0, 1)
+        If hostif = "UART" Then
+            SerialPort1.Write(nlbuf, 0, 1)
+        ElseIf hostif = "SPI" Then
+            writeReadSPI(nlbuf, 2, 0, 1)
+        ElseIf hostif = "HID" Then
+            Dim hidbuf(63) As Byte
+            hidbuf(0) = ATCMDIN
+            hidbuf(1) = &H11
+            writeData(hidbuf, 0, hidbuf.Length)
+        End If
     End Sub
 
     Private Sub SetupToolStripMenuItem1_Click(sender As System.Object, e As System.EventArgs) Handles SetupToolStripMenuItem1.Click
@@ -424,7 +433,7 @@ Partial Public Class Form1
             spiMaster = 1
             hostif = "SPI"
             ' ch_open takes the port number that detect_cheetah left in ch_spiPort, which is 0
-            ' when no in-use port was seen, and the returned handle replaces it.
+            ' when no free port was seen, and the returned handle replaces it.
             ch_spiPort = CheetahApi.ch_open(ch_spiPort)
 
             ' Set the target power state
@@ -522,6 +531,8 @@ Partial Public Class Form1
         ' Start polling the DRDY pin
         If chNum > 0 Or aaNum > 0 Then
             bwDRDY.WorkerSupportsCancellation = True
+            ' Removed first, so a repeated Find Device attaches the handler only once.
+            RemoveHandler bwDRDY.DoWork, AddressOf getSdrdyStatus
             AddHandler bwDRDY.DoWork, AddressOf getSdrdyStatus
             bwDRDY.RunWorkerAsync()
         End If
@@ -693,11 +704,12 @@ Partial Public Class Form1
 
                 ' Determine if the device is in-use
                 Dim inUseStr As String = "   (avail)  "
-                ' Bit &H8000 marks a port in use; it is masked off, and the last in-use port
+                ' Bit &H8000 marks a port in use; it is masked off, and the last free port
                 ' becomes ch_spiPort.
                 If (port And &H8000) <> 0 Then
                     inUseStr = "   (in-use)  "
                     port = port And &H7FFF
+                Else
                     ' Make the last port active
                     ch_spiPort = port
                 End If
@@ -736,11 +748,12 @@ Partial Public Class Form1
                 tmpbyte = ports(i)
                 ' Determine if the device is in-use
                 inUseStr = "   (avail)"
-                ' As with the Cheetah, the last in-use port becomes aa_spiPort after the &H8000
-                ' bit is masked off.
+                ' As with the Cheetah, the last free port becomes aa_spiPort; an in-use port has
+                ' its &H8000 bit masked off for display.
                 If (tmpbyte And &H8000) <> 0 Then
                     inUseStr = "   (in-use)"
                     tmpbyte = tmpbyte And &H7FFF
+                Else
                     aa_spiPort = tmpbyte
                 End If
 

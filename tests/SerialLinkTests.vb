@@ -108,4 +108,22 @@ Public Class SerialLinkTests
         Assert.Equal({75, &HE6, &HF0}, {frame.Length, frame(36), frame(37)})
     End Sub
 
+    <Fact>
+    Public Sub ReceiveTimeoutRefusesTextThatIsNoNumberAndTakesANumber()
+        OpenCom1()
+        f.TextBox1.Clear()
+        Dim enter = Sub(text As String)
+                        f.ToolStripTextBox9.Text = text
+                        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.ToolStripTextBox9.TextBox, {New KeyPressEventArgs(ChrW(13))})
+                    End Sub
+        f.rcvTimeout = 10000
+        ClosingMessageBoxes(Sub() enter("abc"))
+        Assert.DoesNotContain("R2=", f.TextBox1.Text)
+        Assert.Equal(10000, f.rcvTimeout)
+        enter("9000")
+        Assert.Contains("R2=9000", f.TextBox1.Text)
+        Assert.Equal({9000, 9500}, {f.rcvTimeout, f.cmdTimeout})
+        f.rcvTimeout = 10000 : f.cmdTimeout = 10500
+    End Sub
+
 End Class
