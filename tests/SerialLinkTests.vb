@@ -183,4 +183,48 @@ Public Class SerialLinkTests
         Assert.EndsWith("00000000: 30 31 32 33 34 35 36 37 38 39 41 42 43 44 45 46 0123456789ABCDEF" & vbCrLf, f.TextBox1.Text)
     End Sub
 
+    <Fact>
+    Public Sub RawReceiveShowsAFrameThatEndsInTheReadAfterTheFrameBeforeIt()
+        OpenCom1()
+        f.TextBox1.Clear()
+        ' Send/Receive > Receive Raw Data > Start runs this on a worker of its own; Stop ends it.
+        Dim rx = Threading.Tasks.Task.Run(Sub() f.rawServer())
+        WaitForTerminal("OK" & vbCrLf & "> ")
+        ' The port's reads: a whole frame and the start of the next, then the rest of that one.
+        SyncLock f.rcvQLock
+            f.rcvQ.Enqueue(Text.Encoding.ASCII.GetBytes("abcdefghijklmn" & vbCrLf & "> ABCDEFG"))
+            f.rcvQ.Enqueue(Text.Encoding.ASCII.GetBytes("HIJKLMN" & vbCrLf & "> "))
+        End SyncLock
+        WaitForTerminal("4142434445464748494A4B4C4D4E0D0A3E20")
+        f.StopToolStripMenuItem2.PerformClick()
+        While Not rx.IsCompleted
+            Application.DoEvents()
+        End While
+        Assert.Contains("4142434445464748494A4B4C4D4E0D0A3E20", f.TextBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub EtherFrameOfAnOddPingLengthChecksumsItsLastByteAsAPaddedWord()
+        Dim frame = f.createEtherFrame({192, 168, 1, 2}, {0, 0, 0, 0, 0, 1}, {192, 168, 1, 3}, {0, 0, 0, 0, 0, 2}, 33)
+        Assert.Equal({75, &HE6, &HF0}, {frame.Length, frame(36), frame(37)})
+    End Sub
+
+    <Fact>
+    Public Sub ReceiveTimeoutRefusesTextThatIsNoNumberAndTakesANumber()
+        OpenCom1()
+        f.TextBox1.Clear()
+        Dim enter = Sub(text As String)
+                        f.ToolStripTextBox9.Text = text
+                        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.ToolStripTextBox9.TextBox, {New KeyPressEventArgs(ChrW(13))})
+                    End Sub
+        f.rcvTimeout = 10000
+        ClosingMessageBoxes(Sub() enter("abc"))
+        Assert.DoesNotContain("R2=", f.TextBox1.Text)
+        Assert.Equal(10000, f.rcvTimeout)
+        enter("9000")
+        Assert.Contains("R2=9000", f.TextBox1.Text)
+        Assert.Equal({9000, 9500}, {f.rcvTimeout, f.cmdTimeout})
+        f.rcvTimeout = 10000 : f.cmdTimeout = 10500
+    End Sub
+
 End Class
