@@ -41,14 +41,18 @@ Public Class SerialLinkTests
         SeePrompt()
     End Sub
 
-    ' Answers the program's next file dialog with path, as a person types it and clicks Open.
+    ' Answers the program's next file dialog with path, as a person goes to its folder (the dialog's
+    ' start folder may not exist, which Mono's Open refuses), then types its name and clicks Open.
     Private Sub OpenFileWhenAsked(path As String)
-        Dim t As New Timer With {.Interval = 100}
+        Dim t As New Timer With {.Interval = 200}, clicks = 0
         AddHandler t.Tick, Sub()
-                               Dim d = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Text = "Open")
-                               If d Is Nothing Then Return
-                               t.Stop()
-                               d.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                               Dim d = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Text = "Open" AndAlso x.Visible)
+                               If d Is Nothing Then
+                                   If clicks > 0 Then t.Stop()
+                                   Return
+                               End If
+                               d.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = If(clicks = 0, IO.Path.GetDirectoryName(path), path)
+                               clicks += 1
                                CType(d.AcceptButton, Button).PerformClick()
                            End Sub
         t.Start()
@@ -163,7 +167,8 @@ Public Class SerialLinkTests
     <Fact>
     Public Sub SendFileTextFileEndsEachChunkOnTheLineThatPassesTheMinimum()
         OpenCom1()
-        Dim file = IO.Path.GetTempFileName()
+        ' In a folder of its own: the dialog lists no other file there.
+        Dim file = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName, "lines.txt")
         ' Six lines of 301 bytes with their CR LF: four pass the minimum of 1000, two are left.
         IO.File.WriteAllText(file, String.Concat(Enumerable.Repeat(New String("x"c, 299) & vbCrLf, 6)))
         f.sfrepeat = 1 : f.sfchunkmin = 1000 : f.sfchunkmax = 1200
@@ -171,7 +176,7 @@ Public Class SerialLinkTests
         f.TextBox1.Clear()
         OpenFileWhenAsked(file)
         f.TextFileToolStripMenuItem.PerformClick()
-        IO.File.Delete(file)
+        IO.Directory.Delete(IO.Path.GetDirectoryName(file), True)
         Assert.Contains("S1=1204" & vbCr, f.TextBox1.Text)
         Assert.Contains("S1=602" & vbCr, f.TextBox1.Text)
     End Sub
