@@ -63,6 +63,14 @@ Public Class SerialLinkTests
         OpenCom1()
         Assert.True(f.SerialPort1.IsOpen)
         Assert.EndsWith("COM1:115200,8,n,1", f.Text)
+        ' OK with the NONE entry, which the list holds when it finds no port: the open fails and
+        ' says so.
+        Dim dlg = CalleTec.My.MyProject.Forms.Form3
+        ClosingMessageBoxes(Sub() OpenFromMenu(f.ConfigureToolStripMenuItem3, dlg, Sub()
+                                                                                       dlg.ComboBox1.SelectedIndex = dlg.ComboBox1.Items.Add("NONE")
+                                                                                       dlg.Button1.PerformClick()
+                                                                                   End Sub))
+        Assert.False(f.SerialPort1.IsOpen)
     End Sub
 
     <Fact>
