@@ -78,12 +78,7 @@ Public Class ManufacturingTests
         Station()
         f.fmfg = 1
         f.TextBox1.Text = "mfg.bin"
-        Dim again As New Timer With {.Interval = 1}
-        AddHandler again.Tick, Sub()
-                                   again.Stop()
-                                   f.Button9.PerformClick()
-                               End Sub
-        again.Start()
+        RunLater(AddressOf f.Button9.PerformClick, 1)
         f.Button9.PerformClick()
         Assert.Contains("args(0) = BCM9WCD1EVAL1", main.TextBox1.Text)
         Assert.Contains("[MFG FW ] Unit 1 - Failed to flash", main.TextBox1.Text)

@@ -31,6 +31,16 @@ Public Module Modal
         t.Start()
     End Sub
 
+    ' Runs act once, ms after this call, from the window's message loop (so inside a wait).
+    Public Sub RunLater(act As Action, ms As Integer)
+        Dim t As New Timer With {.Interval = ms}
+        AddHandler t.Tick, Sub()
+                               t.Stop()
+                               act()
+                           End Sub
+        t.Start()
+    End Sub
+
     ' Opens dlg through Form1's menu item, as a person does.
     Public Sub OpenFromMenu(item As ToolStripItem, dlg As Form, act As Action)
         WhileShown(dlg, act, AddressOf item.PerformClick)

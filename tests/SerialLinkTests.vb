@@ -104,12 +104,7 @@ Public Class SerialLinkTests
     Public Sub AccessPointCancelledFromHelpDebugLeavesRepliesShowing()
         OpenCom1()
         ' Help > Debug > Cancel, clicked while Access Point (A0) waits for a station.
-        Dim cancel As New Timer With {.Interval = 200}
-        AddHandler cancel.Tick, Sub()
-                                    cancel.Stop()
-                                    f.CancelToolStripMenuItem.PerformClick()
-                                End Sub
-        cancel.Start()
+        RunLater(AddressOf f.CancelToolStripMenuItem.PerformClick, 200)
         f.AccessPointToolStripMenuItem.PerformClick()
         f.TextBox3.Text = "I?"
         f.Button1.PerformClick()
