@@ -153,6 +153,9 @@ Public Class ManufacturingTests
         f.ComboBox10.SelectedItem = "COM2: Serial Port (COM2)"
         Assert.Contains("[POWER  ] ON", main.TextBox1.Text)
         Assert.DoesNotContain("[rUB]TO", main.TextBox1.Text)
+        ' A reply to OUTPUT1 or STATUS? that comes after the wait for STATUS? shows here, not in
+        ' the next test (unless closing the port dropped it).
+        WaitUntil(Function() main.TextBox1.Text.Split({"OK"}, StringSplitOptions.None).Length > 2)
     End Sub
 
     <Fact>

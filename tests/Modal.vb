@@ -41,6 +41,14 @@ Public Module Modal
         t.Start()
     End Sub
 
+    ' Runs the window's messages until done, or five seconds pass.
+    Public Sub WaitUntil(done As Func(Of Boolean))
+        Dim sw = Diagnostics.Stopwatch.StartNew()
+        While Not done() AndAlso sw.ElapsedMilliseconds < 5000
+            Application.DoEvents()
+        End While
+    End Sub
+
     ' Opens dlg through Form1's menu item, as a person does.
     Public Sub OpenFromMenu(item As ToolStripItem, dlg As Form, act As Action)
         WhileShown(dlg, act, AddressOf item.PerformClick)

@@ -26,13 +26,6 @@ Public Class SerialLinkTests
         Assert.EndsWith("OK" & vbCrLf & "> ", f.TextBox1.Text)
     End Sub
 
-    Private Sub WaitUntil(done As Func(Of Boolean))
-        Dim sw = Diagnostics.Stopwatch.StartNew()
-        While Not done() AndAlso sw.ElapsedMilliseconds < 5000
-            Application.DoEvents()
-        End While
-    End Sub
-
     ' Types cmd in the terminal's box and clicks SEND; a reply must follow.
     Private Sub SendAndSee(cmd As String)
         f.TextBox1.Clear()
