@@ -691,26 +691,36 @@ Partial Public Class Form1
         End If
 
         ' Addresses are dotted decimal and MACs are colon-separated hex. A part above 255 or not a
-        ' number throws before any frame is built.
-        For loopie = 0 To 3
-            localiaddr = strToken(ToolStripTextBox16.Text, ".", loopie + 1)
-            destAddr(loopie) = CByte(localiaddr)
-        Next
+        ' number, or a size, count or delay that is no number, stops with a message before any
+        ' frame is built.
+        If Not (IsNumeric(ToolStripTextBox13.Text) And IsNumeric(ToolStripTextBox14.Text) And IsNumeric(ToolStripTextBox15.Text)) Then
+            MsgBox("Size, number of packets and delay must be numbers!", MsgBoxStyle.Critical, "Send Frames")
+            Exit Sub
+        End If
+        Try
+            For loopie = 0 To 3
+                localiaddr = strToken(ToolStripTextBox16.Text, ".", loopie + 1)
+                destAddr(loopie) = CByte(localiaddr)
+            Next
 
-        For loopie = 0 To 5
-            localiaddr = strToken(ToolStripTextBox19.Text, ":", loopie + 1)
-            destMAC(loopie) = Convert.ToInt32(localiaddr, 16)
-        Next
+            For loopie = 0 To 5
+                localiaddr = strToken(ToolStripTextBox19.Text, ":", loopie + 1)
+                destMAC(loopie) = Convert.ToInt32(localiaddr, 16)
+            Next
 
-        For loopie = 0 To 3
-            localiaddr = strToken(ToolStripTextBox18.Text, ".", loopie + 1)
-            srcAddr(loopie) = CByte(localiaddr)
-        Next
+            For loopie = 0 To 3
+                localiaddr = strToken(ToolStripTextBox18.Text, ".", loopie + 1)
+                srcAddr(loopie) = CByte(localiaddr)
+            Next
 
-        For loopie = 0 To 5
-            localiaddr = strToken(ToolStripTextBox17.Text, ":", loopie + 1)
-            srcMAC(loopie) = Convert.ToInt32(localiaddr, 16)
-        Next
+            For loopie = 0 To 5
+                localiaddr = strToken(ToolStripTextBox17.Text, ":", loopie + 1)
+                srcMAC(loopie) = Convert.ToInt32(localiaddr, 16)
+            Next
+        Catch ex As Exception
+            MsgBox("Addresses must be dotted decimal and MACs colon-separated hex!", MsgBoxStyle.Critical, "Send Frames")
+            Exit Sub
+        End Try
 
         ' The parsed length is written back to the box, so the text matches the value used.
         Dim pingLen1 As Integer = CInt(ToolStripTextBox13.Text)
