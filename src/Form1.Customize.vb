@@ -556,9 +556,9 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Each programming-set menu item passes its own set number to PG. WriteCA passes 0.
+    ''' Each programming-set menu item passes its own set number to PG.
     ''' </summary>
-    Private Sub WriteCAToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WriteCAToolStripMenuItem.Click
+    Private Sub Set0ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Set0ToolStripMenuItem.Click
         PG(0)
     End Sub
 

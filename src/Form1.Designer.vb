@@ -20,7 +20,7 @@ Partial Class Form1
         Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
         Me.UpdateFrimwareToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AddressToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.FlashAddrToolStripMenuItem = New System.Windows.Forms.ToolStripTextBox()
+        Me.FlashAddrToolStripTextBox = New System.Windows.Forms.ToolStripTextBox()
         Me.ConfigureToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.EVBToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.JLinkToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -46,7 +46,7 @@ Partial Class Form1
         Me.SerialPortToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ConfigureToolStripMenuItem3 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ChangeBaudRateToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.BaudRateToolStripMenuItem = New System.Windows.Forms.ToolStripComboBox()
+        Me.BaudRateToolStripComboBox = New System.Windows.Forms.ToolStripComboBox()
         Me.CloseToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.SPIToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ModeToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
@@ -66,8 +66,8 @@ Partial Class Form1
         Me.SelectToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FactoryToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.UserToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ClearToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SaveToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SaveZ1ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ClearZ2ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.DisplaySettingsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MACAddressZ5ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SetZ4ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -76,7 +76,7 @@ Partial Class Form1
         Me.ProductNameZNToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripTextBox3 = New System.Windows.Forms.ToolStripTextBox()
         Me.SetVIDPIDZ9ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.VVVVVPPPPToolStripMenuItem = New System.Windows.Forms.ToolStripTextBox()
+        Me.VIDPIDToolStripTextBox = New System.Windows.Forms.ToolStripTextBox()
         Me.WPSPinToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SetZ7ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripTextBox5 = New System.Windows.Forms.ToolStripTextBox()
@@ -111,7 +111,7 @@ Partial Class Form1
         Me.FinishToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.DisconnectToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.WriteCAToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Set0ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Set1ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Set2ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Set3ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -204,8 +204,8 @@ Partial Class Form1
         Me.ToolStripTextBox10 = New System.Windows.Forms.ToolStripTextBox()
         Me.ToolStripSeparator9 = New System.Windows.Forms.ToolStripSeparator()
         Me.ScanToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.RepeatToolStripMenuItem = New System.Windows.Forms.ToolStripComboBox()
-        Me.DelayToolStripMenuItem = New System.Windows.Forms.ToolStripComboBox()
+        Me.RepeatToolStripComboBox = New System.Windows.Forms.ToolStripComboBox()
+        Me.DelayToolStripComboBox = New System.Windows.Forms.ToolStripComboBox()
         Me.ExecuteToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.PingToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ConfigureToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
@@ -238,7 +238,7 @@ Partial Class Form1
         Me.ShowToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.TimeStampToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.LoopmsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem6 = New System.Windows.Forms.ToolStripTextBox()
+        Me.LoopmsToolStripTextBox = New System.Windows.Forms.ToolStripTextBox()
         Me.ApplicationsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CloudToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ConfigureToolStripMenuItem6 = New System.Windows.Forms.ToolStripMenuItem()
@@ -358,16 +358,16 @@ Partial Class Form1
         '
         'AddressToolStripMenuItem
         '
-        Me.AddressToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FlashAddrToolStripMenuItem})
+        Me.AddressToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FlashAddrToolStripTextBox})
         Me.AddressToolStripMenuItem.Name = "AddressToolStripMenuItem"
         Me.AddressToolStripMenuItem.Size = New System.Drawing.Size(415, 46)
         Me.AddressToolStripMenuItem.Text = "Address"
         '
-        'FlashAddrToolStripMenuItem
+        'FlashAddrToolStripTextBox
         '
-        Me.FlashAddrToolStripMenuItem.Name = "FlashAddrToolStripMenuItem"
-        Me.FlashAddrToolStripMenuItem.Size = New System.Drawing.Size(152, 47)
-        Me.FlashAddrToolStripMenuItem.Text = "0x08000000"
+        Me.FlashAddrToolStripTextBox.Name = "FlashAddrToolStripTextBox"
+        Me.FlashAddrToolStripTextBox.Size = New System.Drawing.Size(152, 47)
+        Me.FlashAddrToolStripTextBox.Text = "0x08000000"
         '
         'ConfigureToolStripMenuItem1
         '
@@ -527,17 +527,17 @@ Partial Class Form1
         '
         'ChangeBaudRateToolStripMenuItem
         '
-        Me.ChangeBaudRateToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BaudRateToolStripMenuItem})
+        Me.ChangeBaudRateToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BaudRateToolStripComboBox})
         Me.ChangeBaudRateToolStripMenuItem.Name = "ChangeBaudRateToolStripMenuItem"
         Me.ChangeBaudRateToolStripMenuItem.Size = New System.Drawing.Size(403, 46)
         Me.ChangeBaudRateToolStripMenuItem.Text = "Change Baud Rate (U2)"
         '
-        'BaudRateToolStripMenuItem
+        'BaudRateToolStripComboBox
         '
-        Me.BaudRateToolStripMenuItem.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.BaudRateToolStripMenuItem.Items.AddRange(New Object() {"4800", "9600", "19200", "38400", "57600", "115200", "230400", "460800", "921600", "1382400", "1843200", "2304000", "2764800"})
-        Me.BaudRateToolStripMenuItem.Name = "BaudRateToolStripMenuItem"
-        Me.BaudRateToolStripMenuItem.Size = New System.Drawing.Size(152, 49)
+        Me.BaudRateToolStripComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.BaudRateToolStripComboBox.Items.AddRange(New Object() {"4800", "9600", "19200", "38400", "57600", "115200", "230400", "460800", "921600", "1382400", "1843200", "2304000", "2764800"})
+        Me.BaudRateToolStripComboBox.Name = "BaudRateToolStripComboBox"
+        Me.BaudRateToolStripComboBox.Size = New System.Drawing.Size(152, 49)
         '
         'CloseToolStripMenuItem1
         '
@@ -639,7 +639,7 @@ Partial Class Form1
         '
         'SettingsToolStripMenuItem
         '
-        Me.SettingsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SelectToolStripMenuItem, Me.ClearToolStripMenuItem, Me.SaveToolStripMenuItem, Me.DisplaySettingsToolStripMenuItem, Me.MACAddressZ5ToolStripMenuItem, Me.ProductNameZNToolStripMenuItem, Me.SetVIDPIDZ9ToolStripMenuItem, Me.WPSPinToolStripMenuItem, Me.ResetToFactoryToolStripMenuItem, Me.ToolStripSeparator12, Me.ResetFactoryDefaultsToolStripMenuItem})
+        Me.SettingsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SelectToolStripMenuItem, Me.SaveZ1ToolStripMenuItem, Me.ClearZ2ToolStripMenuItem, Me.DisplaySettingsToolStripMenuItem, Me.MACAddressZ5ToolStripMenuItem, Me.ProductNameZNToolStripMenuItem, Me.SetVIDPIDZ9ToolStripMenuItem, Me.WPSPinToolStripMenuItem, Me.ResetToFactoryToolStripMenuItem, Me.ToolStripSeparator12, Me.ResetFactoryDefaultsToolStripMenuItem})
         Me.SettingsToolStripMenuItem.Name = "SettingsToolStripMenuItem"
         Me.SettingsToolStripMenuItem.Size = New System.Drawing.Size(393, 46)
         Me.SettingsToolStripMenuItem.Text = "Flash Configuration"
@@ -663,17 +663,17 @@ Partial Class Form1
         Me.UserToolStripMenuItem.Size = New System.Drawing.Size(288, 46)
         Me.UserToolStripMenuItem.Text = "User (Z3=1)"
         '
-        'ClearToolStripMenuItem
+        'SaveZ1ToolStripMenuItem
         '
-        Me.ClearToolStripMenuItem.Name = "ClearToolStripMenuItem"
-        Me.ClearToolStripMenuItem.Size = New System.Drawing.Size(410, 46)
-        Me.ClearToolStripMenuItem.Text = "Save Settings (Z1)"
+        Me.SaveZ1ToolStripMenuItem.Name = "SaveZ1ToolStripMenuItem"
+        Me.SaveZ1ToolStripMenuItem.Size = New System.Drawing.Size(410, 46)
+        Me.SaveZ1ToolStripMenuItem.Text = "Save Settings (Z1)"
         '
-        'SaveToolStripMenuItem
+        'ClearZ2ToolStripMenuItem
         '
-        Me.SaveToolStripMenuItem.Name = "SaveToolStripMenuItem"
-        Me.SaveToolStripMenuItem.Size = New System.Drawing.Size(410, 46)
-        Me.SaveToolStripMenuItem.Text = "Clear Settings (Z2)"
+        Me.ClearZ2ToolStripMenuItem.Name = "ClearZ2ToolStripMenuItem"
+        Me.ClearZ2ToolStripMenuItem.Size = New System.Drawing.Size(410, 46)
+        Me.ClearZ2ToolStripMenuItem.Text = "Clear Settings (Z2)"
         '
         'DisplaySettingsToolStripMenuItem
         '
@@ -722,16 +722,16 @@ Partial Class Form1
         '
         'SetVIDPIDZ9ToolStripMenuItem
         '
-        Me.SetVIDPIDZ9ToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.VVVVVPPPPToolStripMenuItem})
+        Me.SetVIDPIDZ9ToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.VIDPIDToolStripTextBox})
         Me.SetVIDPIDZ9ToolStripMenuItem.Name = "SetVIDPIDZ9ToolStripMenuItem"
         Me.SetVIDPIDZ9ToolStripMenuItem.Size = New System.Drawing.Size(410, 46)
         Me.SetVIDPIDZ9ToolStripMenuItem.Text = "Set VID/PID (Z9)"
         '
-        'VVVVVPPPPToolStripMenuItem
+        'VIDPIDToolStripTextBox
         '
-        Me.VVVVVPPPPToolStripMenuItem.Name = "VVVVVPPPPToolStripMenuItem"
-        Me.VVVVVPPPPToolStripMenuItem.Size = New System.Drawing.Size(152, 47)
-        Me.VVVVVPPPPToolStripMenuItem.Text = "0483,5750"
+        Me.VIDPIDToolStripTextBox.Name = "VIDPIDToolStripTextBox"
+        Me.VIDPIDToolStripTextBox.Size = New System.Drawing.Size(152, 47)
+        Me.VIDPIDToolStripTextBox.Text = "0483,5750"
         '
         'WPSPinToolStripMenuItem
         '
@@ -942,16 +942,16 @@ Partial Class Form1
         '
         'ToolStripMenuItem2
         '
-        Me.ToolStripMenuItem2.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.WriteCAToolStripMenuItem, Me.Set1ToolStripMenuItem, Me.Set2ToolStripMenuItem, Me.Set3ToolStripMenuItem})
+        Me.ToolStripMenuItem2.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Set0ToolStripMenuItem, Me.Set1ToolStripMenuItem, Me.Set2ToolStripMenuItem, Me.Set3ToolStripMenuItem})
         Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
         Me.ToolStripMenuItem2.Size = New System.Drawing.Size(277, 46)
         Me.ToolStripMenuItem2.Text = "Cert Set"
         '
-        'WriteCAToolStripMenuItem
+        'Set0ToolStripMenuItem
         '
-        Me.WriteCAToolStripMenuItem.Name = "WriteCAToolStripMenuItem"
-        Me.WriteCAToolStripMenuItem.Size = New System.Drawing.Size(162, 46)
-        Me.WriteCAToolStripMenuItem.Text = "Set 0"
+        Me.Set0ToolStripMenuItem.Name = "Set0ToolStripMenuItem"
+        Me.Set0ToolStripMenuItem.Size = New System.Drawing.Size(162, 46)
+        Me.Set0ToolStripMenuItem.Text = "Set 0"
         '
         'Set1ToolStripMenuItem
         '
@@ -1532,26 +1532,26 @@ Partial Class Form1
         '
         'ScanToolStripMenuItem
         '
-        Me.ScanToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RepeatToolStripMenuItem, Me.DelayToolStripMenuItem, Me.ExecuteToolStripMenuItem1})
+        Me.ScanToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RepeatToolStripComboBox, Me.DelayToolStripComboBox, Me.ExecuteToolStripMenuItem1})
         Me.ScanToolStripMenuItem.Name = "ScanToolStripMenuItem"
         Me.ScanToolStripMenuItem.Size = New System.Drawing.Size(512, 46)
         Me.ScanToolStripMenuItem.Text = "Scan (F0)"
         '
-        'RepeatToolStripMenuItem
+        'RepeatToolStripComboBox
         '
-        Me.RepeatToolStripMenuItem.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.RepeatToolStripMenuItem.Items.AddRange(New Object() {"0", "1", "2", "3", "4", "5", "6", "7", "8", "9", "10", "11", "12", "13", "14", "15", "16", "17", "18", "19", "20"})
-        Me.RepeatToolStripMenuItem.Name = "RepeatToolStripMenuItem"
-        Me.RepeatToolStripMenuItem.Size = New System.Drawing.Size(152, 49)
-        Me.RepeatToolStripMenuItem.ToolTipText = "Repeat Count"
+        Me.RepeatToolStripComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.RepeatToolStripComboBox.Items.AddRange(New Object() {"0", "1", "2", "3", "4", "5", "6", "7", "8", "9", "10", "11", "12", "13", "14", "15", "16", "17", "18", "19", "20"})
+        Me.RepeatToolStripComboBox.Name = "RepeatToolStripComboBox"
+        Me.RepeatToolStripComboBox.Size = New System.Drawing.Size(152, 49)
+        Me.RepeatToolStripComboBox.ToolTipText = "Repeat Count"
         '
-        'DelayToolStripMenuItem
+        'DelayToolStripComboBox
         '
-        Me.DelayToolStripMenuItem.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.DelayToolStripMenuItem.Items.AddRange(New Object() {"0", "250", "500", "750", "1000", "1500", "2000", "2500", "3000", "3500", "4000", "4500", "5000"})
-        Me.DelayToolStripMenuItem.Name = "DelayToolStripMenuItem"
-        Me.DelayToolStripMenuItem.Size = New System.Drawing.Size(152, 49)
-        Me.DelayToolStripMenuItem.ToolTipText = "Scan Delay"
+        Me.DelayToolStripComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.DelayToolStripComboBox.Items.AddRange(New Object() {"0", "250", "500", "750", "1000", "1500", "2000", "2500", "3000", "3500", "4000", "4500", "5000"})
+        Me.DelayToolStripComboBox.Name = "DelayToolStripComboBox"
+        Me.DelayToolStripComboBox.Size = New System.Drawing.Size(152, 49)
+        Me.DelayToolStripComboBox.ToolTipText = "Scan Delay"
         '
         'ExecuteToolStripMenuItem1
         '
@@ -1754,16 +1754,16 @@ Partial Class Form1
         '
         'LoopmsToolStripMenuItem
         '
-        Me.LoopmsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem6})
+        Me.LoopmsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.LoopmsToolStripTextBox})
         Me.LoopmsToolStripMenuItem.Name = "LoopmsToolStripMenuItem"
         Me.LoopmsToolStripMenuItem.Size = New System.Drawing.Size(349, 46)
         Me.LoopmsToolStripMenuItem.Text = "Loop(ms)"
         '
-        'ToolStripMenuItem6
+        'LoopmsToolStripTextBox
         '
-        Me.ToolStripMenuItem6.Name = "ToolStripMenuItem6"
-        Me.ToolStripMenuItem6.Size = New System.Drawing.Size(152, 47)
-        Me.ToolStripMenuItem6.Text = "100"
+        Me.LoopmsToolStripTextBox.Name = "LoopmsToolStripTextBox"
+        Me.LoopmsToolStripTextBox.Size = New System.Drawing.Size(152, 47)
+        Me.LoopmsToolStripTextBox.Text = "100"
         '
         'ApplicationsToolStripMenuItem
         '

@@ -21,7 +21,7 @@ Partial Public Class Form1
         Dim fi As System.IO.FileInfo
         Dim tline, tlines As String
         tempFN = ""
-        addr = FlashAddrToolStripMenuItem.Text
+        addr = FlashAddrToolStripTextBox.Text
         del = ""
         mcu = ""
         fileLen = 0
@@ -91,7 +91,7 @@ Partial Public Class Form1
                 line = ofd1.FileName.Replace("\", "/")
 
                 printText("File: " & line & vbCrLf)
-                addr = FlashAddrToolStripMenuItem.Text
+                addr = FlashAddrToolStripTextBox.Text
                 If jtag = "ST-Link" Then
                     flashCMD = stLinkPath
                     flashCMD_p = (" -P """ & line & """ " & addr & " -V")
@@ -265,7 +265,7 @@ Partial Public Class Form1
         Dim mcu As String = ""
         Dim tlines As String = ""
         Dim u_ver As String
-        addr = FlashAddrToolStripMenuItem.Text
+        addr = FlashAddrToolStripTextBox.Text
         tempFN = ""
         del = ""
         fa = 0

@@ -633,7 +633,7 @@ Partial Public Class Form1
         sendCMDBlocking("ZD", cmdTimeout)
 
     End Sub
-    Private Sub ClearToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearToolStripMenuItem.Click
+    Private Sub SaveZ1ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveZ1ToolStripMenuItem.Click
         If ((hostif = "UART") AndAlso Not SerialPort1.IsOpen) Then
             MsgBox("Serial Port not open!", MsgBoxStyle.Critical, "Serial Port")
             Return
@@ -647,7 +647,7 @@ Partial Public Class Form1
         sendCMDBlocking("Z1", cmdTimeout)
 
     End Sub
-    Private Sub SaveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripMenuItem.Click
+    Private Sub ClearZ2ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearZ2ToolStripMenuItem.Click
         If ((hostif = "UART") AndAlso Not SerialPort1.IsOpen) Then
             MsgBox("Serial Port not open!", MsgBoxStyle.Critical, "Serial Port")
             Return
@@ -765,7 +765,7 @@ Partial Public Class Form1
             sendCMDBlocking("Z4=" + ToolStripTextBox7.Text, cmdTimeout)
         End If
     End Sub
-    Private Sub VVVVVPPPPToolStripMenuItem_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles VVVVVPPPPToolStripMenuItem.KeyPress
+    Private Sub VIDPIDToolStripTextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles VIDPIDToolStripTextBox.KeyPress
         If (e.KeyChar = Chr(13)) Then
             e.Handled = True
 
@@ -778,7 +778,7 @@ Partial Public Class Form1
                 MsgBox("No HID device selected!", MsgBoxStyle.Critical, "HID")
                 Return
             End If
-            sendCMDBlocking("Z9=" + VVVVVPPPPToolStripMenuItem.Text, cmdTimeout)
+            sendCMDBlocking("Z9=" + VIDPIDToolStripTextBox.Text, cmdTimeout)
         End If
     End Sub
     Private Sub ToolStripTextBox3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToolStripTextBox3.KeyPress

@@ -128,7 +128,7 @@ Partial Public Class Form1
 
         fname = Nothing
         fpath = ""
-        addr = FlashAddrToolStripMenuItem.Text
+        addr = FlashAddrToolStripTextBox.Text
         myFile = ""
         stmCore = "stm32f2x"
         myScript = "sflash_write.tcl"

@@ -145,7 +145,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub DelayToolStripMenuItem_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelayToolStripMenuItem.SelectedIndexChanged
+    Private Sub DelayToolStripComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelayToolStripComboBox.SelectedIndexChanged
 
         ' This is skipped while startUp is set, so filling the list at start sends no F2.
         If startUp Then Exit Sub
@@ -162,11 +162,11 @@ Partial Public Class Form1
             End If
         End If
 
-        Me.sendCMDBlocking("F2=" & DelayToolStripMenuItem.ComboBox.SelectedItem.ToString, cmdTimeout)
+        Me.sendCMDBlocking("F2=" & DelayToolStripComboBox.ComboBox.SelectedItem.ToString, cmdTimeout)
 
     End Sub
 
-    Private Sub RepeatToolStripMenuItem_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RepeatToolStripMenuItem.SelectedIndexChanged
+    Private Sub RepeatToolStripComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RepeatToolStripComboBox.SelectedIndexChanged
 
         ' This is skipped while startUp is set, so filling the list at start sends no F1.
         If startUp Then Exit Sub
@@ -183,7 +183,7 @@ Partial Public Class Form1
             End If
         End If
 
-        Me.sendCMDBlocking("F1=" & RepeatToolStripMenuItem.ComboBox.SelectedItem.ToString, cmdTimeout)
+        Me.sendCMDBlocking("F1=" & RepeatToolStripComboBox.ComboBox.SelectedItem.ToString, cmdTimeout)
 
     End Sub
 
@@ -221,7 +221,7 @@ Partial Public Class Form1
 
         ' The timeout allows 25% over repeat times delay. For example, cmdTimeout 1000, repeat 5
         ' and delay 2000 give 1000 + 12500 = 13500 ms.
-        Me.sendCMDBlocking("F0", cmdTimeout + CInt(RepeatToolStripMenuItem.ComboBox.SelectedItem) * CInt(DelayToolStripMenuItem.ComboBox.SelectedItem) * 1.25)
+        Me.sendCMDBlocking("F0", cmdTimeout + CInt(RepeatToolStripComboBox.ComboBox.SelectedItem) * CInt(DelayToolStripComboBox.ComboBox.SelectedItem) * 1.25)
 
     End Sub
 

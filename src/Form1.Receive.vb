@@ -554,7 +554,7 @@ Partial Public Class Form1
         Dim cmd As String = ""
         Dim Tint As Integer
         ' The menu text is the loop interval in milliseconds; non-numeric text throws.
-        Tint = Int(ToolStripMenuItem6.Text)
+        Tint = Int(LoopmsToolStripTextBox.Text)
         Application.DoEvents()
         ' Sends use a 2-minute timeout. It returns to 10 s only when the handler ends normally, so
         ' the Exit Sub paths leave 2 minutes in place.
@@ -688,7 +688,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub TextBox3_Keypress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
+    Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
         Dim cmd As String = ""
         Dim s As String = ""
         ' Set on every key press; restored to 10 s at the end unless an Exit Sub path is taken.

@@ -78,8 +78,8 @@ Partial Public Class Form1
                 JLinkToolStripMenuItem.Checked = False
                 STLinkToolStripMenuItem.Checked = False
 
-                RepeatToolStripMenuItem.ComboBox.SelectedIndex = 0
-                DelayToolStripMenuItem.ComboBox.SelectedIndex = 1
+                RepeatToolStripComboBox.ComboBox.SelectedIndex = 0
+                DelayToolStripComboBox.ComboBox.SelectedIndex = 1
 
                 Windows7SoftAPToolStripMenuItem.Visible = True
 
@@ -167,23 +167,23 @@ Partial Public Class Form1
             ToolStripTextBox22.Text = My.Settings.CSPCNT
 
             ' Setup UART baud rate options
-            BaudRateToolStripMenuItem.Items.Clear()
-            BaudRateToolStripMenuItem.Items.Add(1200)
-            BaudRateToolStripMenuItem.Items.Add(2400)
-            BaudRateToolStripMenuItem.Items.Add(4800)
-            BaudRateToolStripMenuItem.Items.Add(9600)
-            BaudRateToolStripMenuItem.Items.Add(19200)
-            BaudRateToolStripMenuItem.Items.Add(38400)
-            BaudRateToolStripMenuItem.Items.Add(57600)
-            BaudRateToolStripMenuItem.Items.Add(115200)
-            BaudRateToolStripMenuItem.Items.Add(230400)
-            BaudRateToolStripMenuItem.Items.Add(460800)
-            BaudRateToolStripMenuItem.Items.Add(921600)
-            BaudRateToolStripMenuItem.Items.Add(1152000)
-            BaudRateToolStripMenuItem.Items.Add(1382400)
-            BaudRateToolStripMenuItem.Items.Add(1612800)
-            BaudRateToolStripMenuItem.Items.Add(1843200)
-            BaudRateToolStripMenuItem.Items.Add(2073600)
+            BaudRateToolStripComboBox.Items.Clear()
+            BaudRateToolStripComboBox.Items.Add(1200)
+            BaudRateToolStripComboBox.Items.Add(2400)
+            BaudRateToolStripComboBox.Items.Add(4800)
+            BaudRateToolStripComboBox.Items.Add(9600)
+            BaudRateToolStripComboBox.Items.Add(19200)
+            BaudRateToolStripComboBox.Items.Add(38400)
+            BaudRateToolStripComboBox.Items.Add(57600)
+            BaudRateToolStripComboBox.Items.Add(115200)
+            BaudRateToolStripComboBox.Items.Add(230400)
+            BaudRateToolStripComboBox.Items.Add(460800)
+            BaudRateToolStripComboBox.Items.Add(921600)
+            BaudRateToolStripComboBox.Items.Add(1152000)
+            BaudRateToolStripComboBox.Items.Add(1382400)
+            BaudRateToolStripComboBox.Items.Add(1612800)
+            BaudRateToolStripComboBox.Items.Add(1843200)
+            BaudRateToolStripComboBox.Items.Add(2073600)
 
             baudrate = My.Settings.UARTBAUDRATE
 
@@ -552,9 +552,9 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub BaudRateToolStripMenuItem_SelectedIndexChanged(sender As Object, e As EventArgs) Handles BaudRateToolStripMenuItem.SelectedIndexChanged
+    Private Sub BaudRateToolStripComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles BaudRateToolStripComboBox.SelectedIndexChanged
 
-        Dim sb As String = BaudRateToolStripMenuItem.ComboBox.SelectedItem.ToString
+        Dim sb As String = BaudRateToolStripComboBox.ComboBox.SelectedItem.ToString
         Dim buffer(256) As Byte
         Dim msgBuff As String = ""
 

@@ -17,10 +17,10 @@ Partial Class Form1
     Friend WithEvents JLinkToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents STLinkToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ScanToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents RepeatToolStripMenuItem As System.Windows.Forms.ToolStripComboBox
-    Friend WithEvents DelayToolStripMenuItem As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents RepeatToolStripComboBox As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents DelayToolStripComboBox As System.Windows.Forms.ToolStripComboBox
     Friend WithEvents ScanToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents BaudRateToolStripMenuItem As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents BaudRateToolStripComboBox As System.Windows.Forms.ToolStripComboBox
     Friend WithEvents CloseToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ConfigureToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
@@ -44,7 +44,7 @@ Partial Class Form1
     Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents AccessPointToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents AddressToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents FlashAddrToolStripMenuItem As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents FlashAddrToolStripTextBox As System.Windows.Forms.ToolStripTextBox
     Friend WithEvents HIDToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FindDeviceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents VIDToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -56,6 +56,6 @@ Partial Class Form1
     Friend WithEvents SelectToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FactoryToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents UserToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ClearToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SaveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveZ1ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClearZ2ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 End Class

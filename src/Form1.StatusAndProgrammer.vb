@@ -306,7 +306,7 @@ Partial Public Class Form1
         dlgResult = DialogResult.None
 
         'get the address from the drop down menu
-        my_app_addr = FlashAddrToolStripMenuItem.Text
+        my_app_addr = FlashAddrToolStripTextBox.Text
 
 
         fname = ""

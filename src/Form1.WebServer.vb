@@ -237,10 +237,10 @@ Partial Public Class Form1
                 End If
 
                 Dim args = New ServerArgsType
-                args._a = acceptedSocket
-                args._b = webRoot
-                args._c = webDefaultPage
-                Dim webServer As Server = New Server(args._a, args._b, args._c)
+                args.AcceptedSocket = acceptedSocket
+                args.WebRoot = webRoot
+                args.DefaultPage = webDefaultPage
+                Dim webServer As Server = New Server(args.AcceptedSocket, args.WebRoot, args.DefaultPage)
                 webServer.HandleConnection()
             End If
             Application.DoEvents()

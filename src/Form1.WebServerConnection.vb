@@ -18,7 +18,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' These numbers are TFTP error codes as sent on the wire, so they must not be renumbered.
     ''' </summary>
-    Public Enum TFPTEC
+    Public Enum TftpErrorCodes
         NoError = 0            'Not defined, see error message (if any).
         FileNotFound = 1       'File not found.
         AccessViolation = 2    'Access violation.
@@ -310,9 +310,9 @@ Partial Public Class Form1
     End Sub
 
     Public Class ServerArgsType
-        Public _a As Socket
-        Public _b As String
-        Public _c As String
+        Public AcceptedSocket As Socket
+        Public WebRoot As String
+        Public DefaultPage As String
     End Class
 
 

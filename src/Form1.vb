@@ -74,10 +74,7 @@ Partial Public Class Form1
     Friend WithEvents GPIOToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RSSICRToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents InternalBootloaderToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    ''' <summary>
-    ''' Also a ToolStripTextBox, holding unvalidated free text.
-    ''' </summary>
-    Friend WithEvents VVVVVPPPPToolStripMenuItem As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents VIDPIDToolStripTextBox As System.Windows.Forms.ToolStripTextBox
     Friend WithEvents JTAGToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SendRawDataToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReceiveRawDataToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -113,7 +110,7 @@ Partial Public Class Form1
     Friend WithEvents SSLCertKey0ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SSLCertKey1ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents WriteCAToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Set0ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Set1ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Set2ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents OlimexARMUSBOCDToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -131,10 +128,7 @@ Partial Public Class Form1
     Friend WithEvents CYW9WCD1EVAL1ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents BCM9WCD1EVAl1LToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents LoopmsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    ''' <summary>
-    ''' A ToolStripTextBox despite the ToolStripMenuItem6 name.
-    ''' </summary>
-    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents LoopmsToolStripTextBox As System.Windows.Forms.ToolStripTextBox
 
     ''' <summary>
     ''' The As clause covers both names, so fwFileSize is Int32 as well. A file of 2,147,483,648

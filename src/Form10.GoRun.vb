@@ -55,13 +55,13 @@ Partial Public Class Form10
             ' style is used for mac, flash and test (0 = enabled), while fmfg uses 1 = enabled.
             If unit(0) = 1 And unit(1) = 1 And unit(2) = 1 And unit(3) = 1 Then
 
-                printText7(vbCrLf)
+                printText(vbCrLf)
                 printError("No test unit selected" & vbCrLf)
                 Button9.BackColor = Color.Green
                 Exit Sub
             End If
 
-            printText7("[TEST   ] Started" & prompt)
+            printText("[TEST   ] Started" & prompt)
 
             mStartTime = GetTickCount()
 
@@ -145,7 +145,7 @@ Partial Public Class Form10
                 ' stay yellow.
                 If TextBox1.Text = "" Then
                     printError("[MFG FW ] Please select a MFG firmware to program." & vbCrLf)
-                    printText7("[TESTING] Complete" & prompt)
+                    printText("[TESTING] Complete" & prompt)
                     Button9.BackColor = Color.Green
                     Exit Sub
                 End If
@@ -195,7 +195,7 @@ Partial Public Class Form10
                     End If
                     ' retstrn(i) holds the worker's captured output. It is only echoed when
                     ' Form1.jtagDebug is set.
-                    If Form1.jtagDebug Then printText7(retstrn(0))
+                    If Form1.jtagDebug Then printText(retstrn(0))
                 End If
 
                 If (unit(1) = 0) And ComboBox6.SelectedItem <> "" Then
@@ -209,7 +209,7 @@ Partial Public Class Form10
                         Form1.displayText("[MFG FW ] Unit 2 finished" & prompt)
                         mac_results(1) = 1
                     End If
-                    If Form1.jtagDebug Then printText7(retstrn(1))
+                    If Form1.jtagDebug Then printText(retstrn(1))
                 End If
 
                 If (unit(2) = 0) And ComboBox7.SelectedItem <> "" Then
@@ -223,7 +223,7 @@ Partial Public Class Form10
                         Form1.displayText("[MFG FW ] Unit 3 finished" & prompt)
                         mac_results(2) = 1
                     End If
-                    If Form1.jtagDebug Then printText7(retstrn(2))
+                    If Form1.jtagDebug Then printText(retstrn(2))
                 End If
 
                 If (unit(3) = 0) And ComboBox8.SelectedItem <> "" Then
@@ -237,12 +237,12 @@ Partial Public Class Form10
                         Form1.displayText("[MFG FW ] Unit 4 finished" & prompt)
                         mac_results(3) = 1
                     End If
-                    If Form1.jtagDebug Then printText7(retstrn(3))
+                    If Form1.jtagDebug Then printText(retstrn(3))
                 End If
 
                 ' GetTickCount is in milliseconds. For example, a difference of 83500 prints as
                 ' 83.5sec.
-                printText7("[MFG FW ] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & prompt)
+                printText("[MFG FW ] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & prompt)
             End If
 
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -250,10 +250,10 @@ Partial Public Class Form10
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             If mac = 0 Then
                 startTime = GetTickCount()
-                printText7("[TESTING] Program MAC addresses..." & prompt)
+                printText("[TESTING] Program MAC addresses..." & prompt)
 
                 If (unit(0) = 0) And ComboBox5.SelectedItem <> "" Then
-                    printText7("[PRGMMAC] Unit 1, JTAG serial number = " & ComboBox5.SelectedItem & prompt)
+                    printText("[PRGMMAC] Unit 1, JTAG serial number = " & ComboBox5.SelectedItem & prompt)
                     expectedMAC(0) = Form1.getNextMAC(pType)
                     TextBox3.Text = expectedMAC(0)
                     ' The UI thread does not pump messages during MAC programming. Refresh forces
@@ -285,7 +285,7 @@ Partial Public Class Form10
                 End If
 
                 If (unit(1) = 0) And ComboBox6.SelectedItem <> "" Then
-                    printText7("[PRGMMAC] Unit 2, JTAG serial number = " & ComboBox6.SelectedItem & prompt)
+                    printText("[PRGMMAC] Unit 2, JTAG serial number = " & ComboBox6.SelectedItem & prompt)
                     expectedMAC(1) = Form1.getNextMAC(pType)
                     TextBox3.Text = expectedMAC(1)
                     TextBox3.Refresh()
@@ -307,7 +307,7 @@ Partial Public Class Form10
                 End If
 
                 If (unit(2) = 0) And ComboBox7.SelectedItem <> "" Then
-                    printText7("[PRGMMAC] Unit 3, JTAG serial number = " & ComboBox7.SelectedItem & prompt)
+                    printText("[PRGMMAC] Unit 3, JTAG serial number = " & ComboBox7.SelectedItem & prompt)
                     expectedMAC(2) = Form1.getNextMAC(pType)
 
                     TextBox3.Text = expectedMAC(2)
@@ -330,7 +330,7 @@ Partial Public Class Form10
                 End If
 
                 If (unit(3) = 0) And ComboBox8.SelectedItem <> "" Then
-                    printText7("[PRGMMAC] Unit 4: JTAG serial number = " & ComboBox8.SelectedItem & prompt)
+                    printText("[PRGMMAC] Unit 4: JTAG serial number = " & ComboBox8.SelectedItem & prompt)
                     expectedMAC(3) = Form1.getNextMAC(pType)
                     TextBox3.Text = expectedMAC(3)
                     TextBox3.Refresh()
@@ -350,7 +350,7 @@ Partial Public Class Form10
                     End If
 
                 End If
-                printText7("[PRGMMAC] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & vbCrLf & "> ")
+                printText("[PRGMMAC] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & vbCrLf & "> ")
             End If
 
             ' The workers write their outcome into flash_results, so the MFG pass left values
@@ -375,7 +375,7 @@ Partial Public Class Form10
                 ' are neither shown on the LEDs nor summarised.
                 If TextBox2.Text = "" Then
                     printError("[FLASH  ] Please select a Firmware to program." & vbCrLf)
-                    printText7("[FLASH  ] Complete" & prompt)
+                    printText("[FLASH  ] Complete" & prompt)
                     Button9.BackColor = Color.Green
                     Exit Sub
                 End If
@@ -448,7 +448,7 @@ Partial Public Class Form10
                     Form1.displayText("[FLASH  ] Unit 4 finished" & prompt)
                 End If
 
-                printText7("[FLASH  ] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & prompt)
+                printText("[FLASH  ] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & prompt)
             End If
 
             ''''''''''' Check the Flash memory ''''''''''''
@@ -461,13 +461,13 @@ Partial Public Class Form10
 
                 If TextBox2.Text = "" Then
                     printError("[TEST   ] Please select a Firmware to program." & vbCrLf)
-                    printText7("[TEST   ] Complete" & prompt)
+                    printText("[TEST   ] Complete" & prompt)
                     Button9.BackColor = Color.Green
                     Exit Sub
                 End If
 
                 If (unit(0) = 0) And ComboBox5.SelectedItem <> "" Then ' check firmware
-                    printText7("[FLASH  ] Unit 1, JTAG serial number = " & ComboBox5.SelectedItem & prompt)
+                    printText("[FLASH  ] Unit 1, JTAG serial number = " & ComboBox5.SelectedItem & prompt)
                     If ComboBox1.SelectedItem <> "" Then
                         ' The port settings are pBaudRate, 8 data bits and 1 stop bit. The same
                         ' call is used for every unit in verify and test.
@@ -514,7 +514,7 @@ Partial Public Class Form10
                 End If
 
                 If (unit(1) = 0) And ComboBox6.SelectedItem <> "" Then ' check firmware
-                    printText7("[FLASH  ] Unit 2, JTAG serial number = " & ComboBox6.SelectedItem & prompt)
+                    printText("[FLASH  ] Unit 2, JTAG serial number = " & ComboBox6.SelectedItem & prompt)
                     If ComboBox2.SelectedItem <> "" Then
                         Form1.openSP(ComboBox2.SelectedItem, pBaudRate, 0, 8, 1)
                     Else
@@ -546,7 +546,7 @@ Partial Public Class Form10
                 End If
 
                 If (unit(2) = 0) And ComboBox7.SelectedItem <> "" Then ' check firmware
-                    printText7("[FLASH  ] Unit 3, JTAG serial number = " & ComboBox7.SelectedItem & prompt)
+                    printText("[FLASH  ] Unit 3, JTAG serial number = " & ComboBox7.SelectedItem & prompt)
                     If ComboBox3.SelectedItem <> "" Then
                         Form1.openSP(ComboBox3.SelectedItem, pBaudRate, 0, 8, 1)
                     Else
@@ -577,7 +577,7 @@ Partial Public Class Form10
                 End If
 
                 If (unit(3) = 0) And ComboBox8.SelectedItem <> "" Then ' check firmware
-                    printText7("[FLASH  ] Unit 4: JTAG serial number = " & ComboBox8.SelectedItem & prompt)
+                    printText("[FLASH  ] Unit 4: JTAG serial number = " & ComboBox8.SelectedItem & prompt)
                     If ComboBox4.SelectedItem <> "" Then
                         Form1.openSP(ComboBox4.SelectedItem, pBaudRate, 0, 8, 1)
                     Else
@@ -608,13 +608,13 @@ Partial Public Class Form10
 
                 End If
 
-                printText7("[FLASH  ] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & prompt)
+                printText("[FLASH  ] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & prompt)
             End If
 
             'do the tests after programming the units
             If test = 0 Then
                 startTime = GetTickCount()
-                printText7("[TEST   ] Units..." & prompt)
+                printText("[TEST   ] Units..." & prompt)
                 ' The test stage keys on the serial port (ComboBox1..4), while the reset below
                 ' uses the JTAG serial (ComboBox5..8). A selected unit with a port but no JTAG
                 ' serial still gets here.
@@ -659,7 +659,7 @@ Partial Public Class Form10
                     retval = 1
                     retstr = ""
 
-                    printText7("[TEST   ] Unit 2, Port = " & ComboBox2.SelectedItem & prompt)
+                    printText("[TEST   ] Unit 2, Port = " & ComboBox2.SelectedItem & prompt)
 
                     Form1.openSP(ComboBox2.SelectedItem, pBaudRate, 0, 8, 1)
 
@@ -690,7 +690,7 @@ Partial Public Class Form10
                     retval = 1
                     retstr = ""
 
-                    printText7("[TEST   ] Unit 3, Port = " & ComboBox3.SelectedItem & prompt)
+                    printText("[TEST   ] Unit 3, Port = " & ComboBox3.SelectedItem & prompt)
 
                     Form1.openSP(ComboBox3.SelectedItem, pBaudRate, 0, 8, 1)
 
@@ -720,7 +720,7 @@ Partial Public Class Form10
                     retval = 1
                     retstr = ""
 
-                    printText7("[TEST   ] Unit 4, Port = " & ComboBox4.SelectedItem & prompt)
+                    printText("[TEST   ] Unit 4, Port = " & ComboBox4.SelectedItem & prompt)
 
                     Form1.openSP(ComboBox4.SelectedItem, pBaudRate, 0, 8, 1)
 
@@ -746,7 +746,7 @@ Partial Public Class Form10
                 Else
                     test_results(3) = 0 'no unit recorded
                 End If
-                printText7("[TEST   ] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & prompt)
+                printText("[TEST   ] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & prompt)
             End If
 
 
@@ -888,22 +888,22 @@ Partial Public Class Form10
                 End If
             End If
 
-            printText7(prompt)
+            printText(prompt)
 
-            printText7("[TEST   ] Complete" & prompt)
-            printText7("[TOTAL  ] Time: " & ((GetTickCount() - mStartTime) / 1000) & "sec" & prompt)
+            printText("[TEST   ] Complete" & prompt)
+            printText("[TOTAL  ] Time: " & ((GetTickCount() - mStartTime) / 1000) & "sec" & prompt)
 
             Button9.BackColor = Color.Green
             errcnt = 0
 
             'display summary
-            printText7(vbCrLf & vbCrLf & "Test Summary:" & vbCrLf)
+            printText(vbCrLf & vbCrLf & "Test Summary:" & vbCrLf)
             ' Pass and fail pictures come in pairs per unit: 1 uses PictureBox1/2, 2 uses 3/6, 3
             ' uses 4/7 and 4 uses 5/8. Only selected units are listed.
             For i = 0 To 3
                 If unit(i) = 0 Then
                     If pf(i) = 1 Then
-                        printText7("[TEST   ] Unit " & i + 1 & " Passed" & vbCrLf)
+                        printText("[TEST   ] Unit " & i + 1 & " Passed" & vbCrLf)
 
                         If i = 0 Then
                             PictureBox1.Visible = True
@@ -920,7 +920,7 @@ Partial Public Class Form10
                         End If
 
                     Else
-                        printText7("[TEST   ] Unit " & i + 1 & " FAILED" & vbCrLf)
+                        printText("[TEST   ] Unit " & i + 1 & " FAILED" & vbCrLf)
                         errcnt = 1
                         If i = 0 Then
                             PictureBox1.Visible = False

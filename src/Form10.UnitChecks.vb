@@ -213,7 +213,7 @@ Partial Public Class Form10
         results = 1
         ' GetTickCount counts milliseconds, so 4350 elapsed ticks gives 4.35 sec.
         timeiwasted = (GetTickCount - time) / 1000
-        printText7("[JOIN   ] Time = " & timeiwasted & "sec" & prompt)
+        printText("[JOIN   ] Time = " & timeiwasted & "sec" & prompt)
 
         Return results
     End Function
@@ -323,7 +323,7 @@ Partial Public Class Form10
         Dim resp As String
         If TextBox2.Text = "" Then
             printError("Please select a Firmware to program." & vbNewLine)
-            printText7("[FLASH  ] Complete" & prompt)
+            printText("[FLASH  ] Complete" & prompt)
             test_results(unit) = 0
             Return
         End If
@@ -360,7 +360,7 @@ Partial Public Class Form10
             Dim resp2 As String = System.Text.Encoding.GetEncoding(437).GetChars(data)
             ' The gateway is the eighth comma-separated field of the C? reply.
             Dim ip As String = Form1.strToken(resp2, ",", 8)
-            printText7("[TEST   ] Gateway:  " & ip & prompt)
+            printText("[TEST   ] Gateway:  " & ip & prompt)
 
             ' Ping Gateway IP
             Form1.sendCMDBlocking("T1=" & ip, 1000)
@@ -375,7 +375,7 @@ Partial Public Class Form10
                 test_results(unit) = 0
                 printError("[TEST   ] Unit " & unit + 1 & " - PING FAILED" & vbNewLine)
             Else
-                printText7("[TEST   ] Ping: " & resp3 & prompt)
+                printText("[TEST   ] Ping: " & resp3 & prompt)
             End If
         End If
 
@@ -442,13 +442,13 @@ Partial Public Class Form10
         Else
             Form1.updateTestLog(mac, sn, product, revision, Convert.ToInt32(resp_int), mac_results(unit), flash_results(unit), test_results(unit), CInt(-1))
         End If
-        printText7(prompt)
+        printText(prompt)
 
         If test_results(unit) = -1 Then
             test_results(unit) = 1
         End If
     End Sub
-    Public Sub printText7(ByRef msg As String)
+    Public Sub printText(ByRef msg As String)
         Form1.displayText(msg)
     End Sub
 
