@@ -46,7 +46,7 @@ Partial Public Class Form1
     Public mode As String = ""
     Public upcore As String = ""
     Public cmdmode As Integer = 1
-    Public delim As String = vbCrLf.ToString()
+    Public delim As String = vbCrLf
     Public atcmdset As Integer = -1
     Public stopCnt As Integer = 0
     Dim tarray() As Char = {ChrW(&H15), ChrW(0)}

@@ -291,7 +291,7 @@ Partial Public Class Form1
                     Array.Copy(tmpbuf, 0, rcvbuf, 0, rs.Length)
                     rlen = rs.Length
                 Else
-                    Array.Copy(tmpbuf, 0, rcvbuf, 0, tmpbuf.Length - 0)
+                    Array.Copy(tmpbuf, 0, rcvbuf, 0, tmpbuf.Length)
                     rlen = rcvbufsize
                 End If
             End If
@@ -526,7 +526,7 @@ Partial Public Class Form1
     Private Sub SerialPort1_DataReceived(ByVal sender As System.Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles SerialPort1.DataReceived
         Dim buf() As Byte
 
-        Dim temp As Integer = 0
+        Dim bytesRead As Integer = 0
         Dim i As Integer
         Dim rstr As String = ""
         ' DataReceived is raised on a worker thread. Each read goes into a new array, so queued
@@ -535,7 +535,7 @@ Partial Public Class Form1
             Try
                 i = SerialPort1.BytesToRead()
                 buf = New Byte(i - 1) {}
-                temp = SerialPort1.Read(buf, 0, i)
+                bytesRead = SerialPort1.Read(buf, 0, i)
                 SyncLock rcvQLock
                     rcvQ.Enqueue(buf)
                 End SyncLock
@@ -598,9 +598,7 @@ Partial Public Class Form1
                     Dim p1 As Integer = pdata.IndexOf(vbCr)
                     ' S0 command
                     cmd = pdata.Substring(0, p1)
-                    Dim p3 As Integer
-                    p3 = pdata.Length - p1 - 1
-                    Dim tx As Byte() = System.Text.Encoding.GetEncoding(437).GetBytes(pdata.Substring(p1 + 1, p3))
+                    Dim tx As Byte() = System.Text.Encoding.GetEncoding(437).GetBytes(pdata.Substring(p1 + 1, pdata.Length - p1 - 1))
                     sendDataBytesBlocking(cmd, tx, rcvTimeout)
                 ElseIf hostif = "HID" Then
                     ' Over HID only the first two characters form the command; everything after
@@ -619,9 +617,7 @@ Partial Public Class Form1
                     If Not pdata.Contains(vbCr) Then pdata &= vbCr
                     Dim p1 As Integer = pdata.IndexOf(vbCr)
                     cmd = pdata.Substring(0, p1)
-                    Dim p3 As Integer
-                    p3 = pdata.Length - p1 - 1
-                    Dim tx As Byte() = System.Text.Encoding.GetEncoding(437).GetBytes(pdata.Substring(p1 + 1, p3))
+                    Dim tx As Byte() = System.Text.Encoding.GetEncoding(437).GetBytes(pdata.Substring(p1 + 1, pdata.Length - p1 - 1))
                     sendCMD(pdata)
                 ElseIf hostif = "HID" Then
                     Dim p1 As Integer = pdata.IndexOf(vbCr)
@@ -641,9 +637,7 @@ Partial Public Class Form1
                     If Not pdata.Contains(vbCr) Then pdata &= vbCr
                     Dim p1 As Integer = pdata.IndexOf(vbCr)
                     cmd = pdata.Substring(0, p1)
-                    Dim p3 As Integer
-                    p3 = pdata.Length - p1 - 1
-                    Dim tx As Byte() = System.Text.Encoding.GetEncoding(437).GetBytes(pdata.Substring(p1 + 1, p3))
+                    Dim tx As Byte() = System.Text.Encoding.GetEncoding(437).GetBytes(pdata.Substring(p1 + 1, pdata.Length - p1 - 1))
                     sendDataBytesBlocking(cmd, tx, rcvTimeout * 2)
                 ElseIf hostif = "HID" Then
                     Dim p1 As Integer = pdata.IndexOf(vbCr)
@@ -694,7 +688,7 @@ Partial Public Class Form1
         ' Set on every key press; restored to 10 s at the end unless an Exit Sub path is taken.
         rcvTimeout = 2 * 60000
         ' Only Enter sends; SuppressKeyPress keeps it out of the text box.
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
             e.Handled = True
             If hostif = "UART" Then

@@ -76,7 +76,7 @@ Partial Public Class Form1
                     HIDDTXSZ = ATCMDINSZ - 3    'DataLen=MaxPacketLen-3   
                     ' "/" is floating division in VB, so Ceiling rounds up. More than 255 packets
                     ' would overflow the Byte NumOfPkts.
-                    NumOfPkts = Ceiling(CDbl(data.Length / HIDDTXSZ))   'Total # of packets to be sent
+                    NumOfPkts = Ceiling(data.Length / HIDDTXSZ)   'Total # of packets to be sent
                     ReportNo = &H0  'Report Number Start @ 0
                 Else
                     HIDDTXSZ = ATCMDINSZ - 1    'DataLen=MaxPacketLen-1
@@ -255,7 +255,7 @@ Done:
                 'Packet Sequencing
                 If TXPacketSequencingToolStripMenuItem.Checked = True Then  'TX Packet Sequencing
                     HIDDTXSZ = ATCMDINSZ - 3    'DataLen=MaxPacketLen-3   
-                    NumOfPkts = Ceiling(CDbl(data.Length / HIDDTXSZ))   'Total # of packets to be sent
+                    NumOfPkts = Ceiling(data.Length / HIDDTXSZ)   'Total # of packets to be sent
                     ReportNo = &H0  'Report Number Start @ 0
                 Else
                     HIDDTXSZ = ATCMDINSZ - 1    'DataLen=MaxPacketLen-1
@@ -299,7 +299,7 @@ Done:
                 ' Gather data from packets
                 Dim ReadStartTime As Double = GetTickCount()
                 ' The HID path looks for LF followed by "> ", not CRLF as over UART.
-                While (wkstr.LastIndexOf("" & vbLf & "> ") <= -1)
+                While (wkstr.LastIndexOf(vbLf & "> ") <= -1)
 
                     ' In an incoming report, byte 1 is the payload length and the payload starts
                     ' at byte 2. A length of 5 means bytes 2 through 6.
@@ -359,7 +359,7 @@ Done:
         Dim ReportNo, NumOfPkts As Byte
         Dim l, i, j, k, p, tlen As Integer
         Dim rtn As Boolean
-        Dim data1, wkstr, HIDdata As String
+        Dim reply, wkstr, HIDdata As String
         Dim rcvbuff(2048) As Byte
         Dim ptr As Integer = 0
         Dim datastring As String = ""
@@ -368,7 +368,7 @@ Done:
         Dim crlfi As Integer = -1
         wkstr = ""
         HIDdata = ""
-        data1 = ""
+        reply = ""
         Dim StartTime As New Stopwatch       'Measure Execution time
 
         Dim s As Double = GetTickCount()
@@ -456,9 +456,9 @@ Done:
                         Loop
                         Monitor.Exit(rcvQLock)
 
-                        ' data1 keeps every chunk, so a prompt split across reads is still found.
-                        data1 += wkstr
-                        crlfi = data1.LastIndexOf(vbCrLf & "> ")
+                        ' reply keeps every chunk, so a prompt split across reads is still found.
+                        reply += wkstr
+                        crlfi = reply.LastIndexOf(vbCrLf & "> ")
                         wkstr = ""
 
                         If appCancel Then
@@ -470,7 +470,7 @@ Done:
                             displayText("[sDBB ]BTW(" & SerialPort1.BytesToWrite & ")" + vbCrLf)
                         End If
                         If (GetTickCount() - s) > timeout Then
-                            displayText("[sDBB ]" + "TO(" & data1.Length & ")" + vbCrLf)
+                            displayText("[sDBB ]" + "TO(" & reply.Length & ")" + vbCrLf)
                             ' Without infinite, the loop stops at the first timeout and whatever
                             ' arrived is shown.
                             If infinite = False Then Exit While    'Exit loop if not infinite
@@ -478,7 +478,7 @@ Done:
                         End If
                     End While
 
-                    displayText(data1)
+                    displayText(reply)
 
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Critical, "sendDataBytesBlocking")
@@ -513,7 +513,7 @@ Done:
                 'Packet Sequencing
                 If TXPacketSequencingToolStripMenuItem.Checked = True Then  'TX Packet Sequencing
                     HIDDTXSZ = ATCMDINSZ - 3    'DataLen=MaxPacketLen-3   
-                    NumOfPkts = Ceiling(CDbl(HIDdata.Length / HIDDTXSZ))   'Total # of packets to be sent
+                    NumOfPkts = Ceiling(HIDdata.Length / HIDDTXSZ)   'Total # of packets to be sent
                     ReportNo = &H0  'Report Number Start @ 0
                 Else
                     HIDDTXSZ = ATCMDINSZ - 1    'DataLen=MaxPacketLen-1
@@ -562,7 +562,7 @@ Done:
                     ' Data reports are sized by ATDATAINSZ but built in the ATCMDINSZ buffer.
                     ' ATDATAINSZ must not exceed ATCMDINSZ, or the copy runs past the buffer.
                     HIDDTXSZ = ATDATAINSZ - 3    'DataLen=MaxPacketLen-3   
-                    NumOfPkts = Ceiling(CDbl(data.Length / HIDDTXSZ))   'Total # of packets to be sent
+                    NumOfPkts = Ceiling(data.Length / HIDDTXSZ)   'Total # of packets to be sent
                     ' Sequence numbers restart at 1 for the data portion.
                     ReportNo = &H0  'Report Number Start @ 0
                 Else
@@ -612,7 +612,7 @@ Done:
                         displayText(datastring)
                     End If
                 End If
-                While (data1.LastIndexOf("" & vbLf & "> ") <= -1)
+                While (reply.LastIndexOf(vbLf & "> ") <= -1)
 
                     rtn = readData(HIDBinData, HIDBinData.Length)
                     If (HIDBinData(1) > 0) Then
@@ -620,21 +620,21 @@ Done:
                             wkstr += Chr(HIDBinData(k))
                         Next
 
-                        data1 += wkstr
+                        reply += wkstr
                         wkstr = ""
                     End If
 
                     ' s was taken before anything was sent, so over HID the timeout also covers
                     ' the transmit time.
                     If (GetTickCount() - s) > timeout Then
-                        data1 += "[sDBB]TO Error!" + vbCrLf
+                        reply += "[sDBB]TO Error!" + vbCrLf
                         Exit While
                     End If
 
                     Application.DoEvents()
                 End While
 
-                displayText(data1)
+                displayText(reply)
             End If  'If myDeviceDetected = True Then
             Unblk()     'Unblock main thread
         End If 'If hostif = "HID" Then

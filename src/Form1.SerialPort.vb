@@ -17,8 +17,6 @@ Partial Public Class Form1
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Dim ea As EventArgs = Nothing
-
         Text = "Pellemex Systems eS-WiFI Demo"
         Width = 800
         ' Height grows by 156 before the resize call below, so the layout uses the enlarged
@@ -26,7 +24,7 @@ Partial Public Class Form1
         Height = Height + 156
 
         ' this will thrash all components on the form
-        Form1_Resize(vbNull, ea)
+        Form1_Resize(vbNull, Nothing)
 
         Try
             Dim fi As FileInfo = New System.IO.FileInfo(System.Reflection.Assembly.GetExecutingAssembly().Location)
@@ -128,7 +126,7 @@ Partial Public Class Form1
                 ssid = My.Settings.SSID
                 pass = My.Settings.PASS
                 security = Convert.ToInt32(My.Settings.SECURITY)
-                dhcp = Convert.ToInt32((My.Settings.DHCP))
+                dhcp = Convert.ToInt32(My.Settings.DHCP)
                 ipaddr = My.Settings.IPADDR
 
                 ' cloud settings
@@ -209,7 +207,7 @@ Partial Public Class Form1
 
         Dim y_margin As Integer = 200
 
-        ' The first call only sets rsize_count. Layout is applied from the second call on.
+        ' rsize_count starts at 1 and is never set to 0, so layout is applied on every call.
         If (rsize_count > 0) Then
 
             ' resize text box to match window
@@ -420,7 +418,7 @@ Partial Public Class Form1
             For Each item As ManagementObject In searcher.Get()
                 If item IsNot Nothing Then
 
-                    caption = (item("Caption"))
+                    caption = item("Caption")
 
                     If caption <> "" Then
                         If (caption.Contains("(COM")) Then

@@ -131,8 +131,7 @@ Partial Public Class Form1
     Friend WithEvents LoopmsToolStripTextBox As System.Windows.Forms.ToolStripTextBox
 
     ''' <summary>
-    ''' The As clause covers both names, so fwFileSize is Int32 as well. A file of 2,147,483,648
-    ''' bytes (2 GiB) or more does not fit.
+    ''' A file of 2,147,483,648 bytes (2 GiB) or more does not fit.
     ''' </summary>
     Public fwFileSize As Int32   ' receive size 
     Public mtype As String  ' module type
@@ -166,13 +165,8 @@ Partial Public Class Form1
     '
     ' class-level variables for HID communication
     '
-    ' set this to TRUE when we have a valid device
     ' a name we'll use to create the device on the file system
     Private myDevicePathName As String
-    ' declare an object for each class this form will use
-    ' a flag that the two are in the process of transferring data
-    ' to prevent collisions between the accessing thread and the 
-    ' filesstream thread. 
     ''' <summary>
     ''' Shared, so one timer serves every Form1 instance. System.Timers.Timer raises Elapsed on a
     ''' thread-pool thread unless SynchronizingObject is set. An Elapsed can still arrive just after
@@ -208,22 +202,12 @@ Partial Public Class Form1
     Public mqttun As String     ' mqtt username
     Public mqttpswd As String ' mqtt password
     Public nob As Int32          ' number of bytes
-#Region "TFTP Globals"
-#End Region
 #Region "webServer Globals"
     Public remoteEPaddr As String  ' the address of the remote device when accept occurs
     Public remoteEPport As String  ' the port of the remote device when accept occurs
 #End Region
     Public lastRemoteIP As String
     Public lastRemotePort As String
-    ''' <summary>
-    ''' The single As clause makes both rtr and ps Boolean.
-    ''' </summary>
     Public ps As Boolean
-#Region "rawData"
-    ' for GUI setup
-    ' for data throughput measurement
-    ' for spi auto enumeration
-#End Region
 
 End Class
