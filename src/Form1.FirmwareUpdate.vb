@@ -11,7 +11,7 @@ Partial Public Class Form1
         Dim endTick As Long
         Dim addr As String
         Dim fileLen As Integer
-        Dim del, u_ver, line, mcu, tempFN As String
+        Dim fileFilter, u_ver, line, mcu, tempFN As String
         Dim result As DialogResult
         ' Starts as "1x" because ST-Link skips detection, so an ST-Link session always takes the
         ' stm32f1x branch and the M3 file filter.
@@ -22,7 +22,7 @@ Partial Public Class Form1
         Dim tline, tlines As String
         tempFN = ""
         addr = FlashAddrToolStripTextBox.Text
-        del = ""
+        fileFilter = ""
         mcu = ""
         fileLen = 0
 
@@ -46,19 +46,19 @@ Partial Public Class Form1
         If rtn = "1x" Then
             u_proc = "stm32f1x"
             printText("Detected a ISM4319-M3-L44 module." & vbCrLf & vbCrLf)
-            del = "M3 Bin files|*-M3-*.bin;*_M3_*.bin"
+            fileFilter = "M3 Bin files|*-M3-*.bin;*_M3_*.bin"
         ElseIf rtn = "2x" Then
             u_proc = "stm32f2x"
             printText("Detected a ISM43362-M3G-L44 module." & vbCrLf & vbCrLf)
-            del = "M3G Bin files|*-M3G-*.bin;*_M3G_*.bin"
+            fileFilter = "M3G Bin files|*-M3G-*.bin;*_M3G_*.bin"
         ElseIf rtn = "4x" Then
             u_proc = "stm32f4x"
             printText("Detected a ISM43341-M4G-L44." & vbCrLf & vbCrLf)
-            del = "M4G Bin files|*-M4G-*.bin;*_M4G_*.bin"
+            fileFilter = "M4G Bin files|*-M4G-*.bin;*_M4G_*.bin"
         ElseIf rtn = "41x" Then
             u_proc = "stm32f4x"
             printText("Detected a ISM4343-WBM-L151." & vbCrLf & vbCrLf)
-            del = "WBM Bin files|*43-WBM-*.bin;*43_WBM_*.bin"
+            fileFilter = "WBM Bin files|*43-WBM-*.bin;*43_WBM_*.bin"
         ElseIf rtn = "4390x" Then
             u_proc = "bcm4390x"
             displayText("Detected a ISM4390x module, ")
@@ -67,10 +67,10 @@ Partial Public Class Form1
             If MsgBox("Is this a ISM43907-WxM-L170?", MsgBoxStyle.YesNo, "ISM4390x") = MsgBoxResult.Yes Then
                 displayText("ISM43907-WxM-L170 module." & vbCrLf & vbCrLf)
                 mcu = "ISM43907_WM_L170-SoC.43909"
-                del = "WxM Bin files|*7-W*M-*.bin;*7_W*M_*.bin"
+                fileFilter = "WxM Bin files|*7-W*M-*.bin;*7_W*M_*.bin"
             Else
                 displayText("ISM43903-R48-L54 module." & vbCrLf & vbCrLf)
-                del = "R48 Bin files|*-R48-*.bin;*_R48_*.bin"
+                fileFilter = "R48 Bin files|*-R48-*.bin;*_R48_*.bin"
                 mcu = "ISM43903_R48_L54-SoC.43909"
             End If
         Else
@@ -81,7 +81,7 @@ Partial Public Class Form1
         End If
 
         Using ofd1 As New OpenFileDialog
-            ofd1.Filter = del & "|All Files(*.*)|*.*"
+            ofd1.Filter = fileFilter & "|All Files(*.*)|*.*"
             result = ofd1.ShowDialog()
 
             If result = Windows.Forms.DialogResult.OK And ofd1.FileName <> String.Empty Then
@@ -100,7 +100,7 @@ Partial Public Class Form1
                     ' Relative to the current directory, which is also the process working
                     ' directory below, so the tool must be started from the folder that holds
                     ' "download".
-                    flashCMD = ("""" & tempFN.ToString & "\download\Tools\OpenOCD" & u_ver & "\Win32\openocd-all-brcm-libftdi.exe""")
+                    flashCMD = ("""" & tempFN & "\download\Tools\OpenOCD" & u_ver & "\Win32\openocd-all-brcm-libftdi.exe""")
                     If u_proc = "bcm4390x" Then
                         ' Only the bcm4390x path adds this script search directory, used when
                         ' sflash_write.tcl is loaded.
@@ -256,9 +256,9 @@ Partial Public Class Form1
         Dim dd As String
         Dim tline As String = ""
         Dim line As String = ""
-        Dim fa, numlines As Integer
+        Dim fileLen, numlines As Integer
         Dim u_proc As String = ""
-        Dim del As String
+        Dim fileFilter As String
         Dim result As DialogResult
         Dim ncp_gen As Integer = 0
         Dim rev As String = ""
@@ -267,8 +267,8 @@ Partial Public Class Form1
         Dim u_ver As String
         addr = FlashAddrToolStripTextBox.Text
         tempFN = ""
-        del = ""
-        fa = 0
+        fileFilter = ""
+        fileLen = 0
         ' nob is a field; the progress count starts again for each flash.
         nob = 0
         dd = ""
@@ -309,12 +309,12 @@ Partial Public Class Form1
         ElseIf rtn = "41x" Then
             u_proc = "stm32f4x"
             displayText("Detected a ISM4343-WBM-L151 module." & vbCrLf & vbCrLf)
-            del = "WBM Bin files|*43-WBM-*.bin;*43_WBM_*.bin"
+            fileFilter = "WBM Bin files|*43-WBM-*.bin;*43_WBM_*.bin"
         ElseIf rtn = "41x" Then
             u_proc = "stm32f4x"
             displayText("Detected a ISM4343-WBM-L151." & vbCrLf & vbCrLf)
 
-            del = "WBM Bin files|*43-WBM-*.bin;*43_WBM_*.bin"
+            fileFilter = "WBM Bin files|*43-WBM-*.bin;*43_WBM_*.bin"
 
         ElseIf rtn = "4390x" Then
             u_proc = "bcm4390x"
@@ -326,20 +326,20 @@ Partial Public Class Form1
                 If MsgBox("Is this a ISM43907-WxM-L170?", MsgBoxStyle.YesNo, "ISM4390x") = MsgBoxResult.Yes Then
                     displayText("ISM43907-WxM-L170 module." & vbCrLf & vbCrLf)
                     mcu = "ISM43907_WM_L170-SoC.43909"
-                    del = "WxM Bin files|*7-W*M-*.bin;*7_W*M_*.bin"
+                    fileFilter = "WxM Bin files|*7-W*M-*.bin;*7_W*M_*.bin"
                 Else
                     displayText("ISM43903-R48-L54 module." & vbCrLf & vbCrLf)
-                    del = "R48 Bin files|*-R48-*.bin;*_R48_*.bin"
+                    fileFilter = "R48 Bin files|*-R48-*.bin;*_R48_*.bin"
                     mcu = "ISM43903_R48_L54-SoC.43909"
                 End If
             Else
                 If rev = "43907" Then
                     displayText("ISM43907-WxM-L170 module." & vbCrLf & vbCrLf)
                     mcu = "ISM43907_WM_L170-SoC.43909"
-                    del = "WxM Bin files|*7-W*M-*.bin;*7_W*M_*.bin"
+                    fileFilter = "WxM Bin files|*7-W*M-*.bin;*7_W*M_*.bin"
                 Else
                     displayText("ISM43903-R48-L54 module." & vbCrLf & vbCrLf)
-                    del = "R48 Bin files|*-R48-*.bin;*_R48_*.bin"
+                    fileFilter = "R48 Bin files|*-R48-*.bin;*_R48_*.bin"
                     mcu = "ISM43903_R48_L54-SoC.43909"
                 End If
             End If
@@ -359,7 +359,7 @@ Partial Public Class Form1
 
             If result = Windows.Forms.DialogResult.OK And ofd1.FileName <> String.Empty Then
                 line = ofd1.FileName
-                fa = CInt(My.Computer.FileSystem.GetFileInfo(line).Length)
+                fileLen = CInt(My.Computer.FileSystem.GetFileInfo(line).Length)
                 line = line.Replace("\", "/")
 
                 printText("File: " & line & vbCrLf)
@@ -370,7 +370,7 @@ Partial Public Class Form1
                 Else
                     line = ("{" & line & "}")
                     tempFN = "."
-                    flashCMD = ("""" & tempFN.ToString & "\download\Tools\OpenOCD" & u_ver & "\Win32\openocd-all-brcm-libftdi.exe""")
+                    flashCMD = ("""" & tempFN & "\download\Tools\OpenOCD" & u_ver & "\Win32\openocd-all-brcm-libftdi.exe""")
                     If u_proc = "bcm4390x" Then
                         flashCMD_p = flashCMD_p & " -s ./download/Tools/OpenOCD" & u_ver & "/scripts"
                     End If
@@ -448,10 +448,10 @@ Partial Public Class Form1
                                         If nob = 0 Then
                                             printText(vbCrLf)
                                         End If
-                                        ' The running total is printed against fa, the file's
+                                        ' The running total is printed against fileLen, the file's
                                         ' length.
                                         nob = nob + Convert.ToInt32(tline.Substring(11, 5))
-                                        printText(nob & " of " & fa & vbCrLf)
+                                        printText(nob & " of " & fileLen & vbCrLf)
                                     End If
                                     numlines = numlines + 1
                                 End If
@@ -520,12 +520,12 @@ Partial Public Class Form1
         End If
         If jtag <> "ST-Link" Then
             tempFN = "."
-            detectCMD = ("""" & tempFN.ToString & "\download\Tools\OpenOCD" & u_ver & "\Win32\openocd-all-brcm-libftdi.exe""")
+            detectCMD = ("""" & tempFN & "\download\Tools\OpenOCD" & u_ver & "\Win32\openocd-all-brcm-libftdi.exe""")
 
 
             detectCMD_p = detectCMD_p & " -f "
 
-            ' Appends ".cfg" only when the name doesn't already end in it, so callers can pass
+            ' Appends ".cfg" only when the name doesn't already contain it, so callers can pass
             ' either form.
             If jtag <> "" And Not jtag.Contains(".cfg") Then
                 detectCMD_p = (detectCMD_p & "./download/Tools/OpenOCD" & u_ver & "/" & jtag & ".cfg")

@@ -2,14 +2,6 @@ Imports CalleTec.Form1
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
-#Region " Constructors and Destructor "
-
-#End Region
-
-
-#Region " Windows Form Designer generated code "
-
-#End Region
 
 #Region "JTag"
     Public Function resetSTM32(ByRef core As String, ByRef jtag As String) As String
@@ -33,7 +25,7 @@ Partial Public Class Form1
         If (jtag <> "ST-Link") Then
 
             fpath = "."
-            fname = """" + fpath.ToString + "\download\Tools\OpenOCD" + openocd_ver + "\Win32\openocd-all-brcm-libftdi.exe"""
+            fname = """" + fpath + "\download\Tools\OpenOCD" + openocd_ver + "\Win32\openocd-all-brcm-libftdi.exe"""
             cmd = cmd + " -f ./download/Tools/OpenOCD" + openocd_ver + "/" + jtag + ".cfg"
             cmd = cmd + " -f ./download/Tools/OpenOCD" + openocd_ver + "/" + core + ".cfg"
             ' bcm4390x loads no -flash-app.cfg. Other cores load it before the init, reset run and
@@ -138,7 +130,7 @@ Partial Public Class Form1
         myEndAddress = ""
         fname = "{" & fname & "}"
         fpath = "."
-        fname = """" + fpath.ToString + "\download\Tools\OpenOCD\Win32\openocd-all-brcm-libftdi.exe"""
+        fname = """" + fpath + "\download\Tools\OpenOCD\Win32\openocd-all-brcm-libftdi.exe"""
         cmd = cmd + " -f ./download/Tools/OpenOCD/" + jtag
         cmd = cmd + " -f ./download/Tools/OpenOCD/" + myFw + ".cfg"
         cmd = cmd + " -f ./download/Tools/OpenOCD/" + stmCore + ".cfg"
@@ -226,7 +218,7 @@ Partial Public Class Form1
         If (Not debugWiFi) Then
             ' Through the module the buffer holds octets + 6 bytes, e.g. 518 for octets = 512; over
             ' direct sockets a full datagram, octets + 4. The ReDim below sets the length to
-            ' exactly rcvbufsize. rcvbufsize is a shared field, so this also changes the size
+            ' exactly rcvbufsize. rcvbufsize is a form field, so this also changes the size
             ' PutFile uses later.
             rcvbufsize = octets + 4 + 2
         Else
@@ -297,20 +289,20 @@ Partial Public Class Form1
             If appCancel Then
                 Exit Do
             End If
-            If (rcvBuffer(1) = 5) Then    'ERROR pkt
+            If (rcvBuffer(1) = Opcodes.Err) Then    'ERROR pkt
                 If (debugWiFi) Then
                     closeSocket(socket)
                 End If
                 fs.Close()
                 displayText("Error: ")
                 ' The error code is bytes 2-3, big-endian; the message text starts at byte 4.
-                displayText(((rcvBuffer(2) * 256 And 65280) + rcvBuffer(3)).ToString + "," + System.Text.Encoding.GetEncoding(437).GetString(rcvBuffer, 4, rcvBuffer.Length - 5).Trim.ToString)
+                displayText(((rcvBuffer(2) * 256 And 65280) + rcvBuffer(3)).ToString + "," + System.Text.Encoding.GetEncoding(437).GetString(rcvBuffer, 4, rcvBuffer.Length - 5).Trim)
                 displayText(vbCrLf)
                 Exit Do
             End If
             If debugTFTP Then printText(vbCrLf + "[TFTP   ] OPC = " + rcvBuffer(1).ToString + vbCrLf)
             Dim blcntCurrent As Integer
-            If (rcvBuffer(1) = 6) Then
+            If (rcvBuffer(1) = Opcodes.OAck) Then
                 'OACK
                 If debugTFTP Then displayText("[TFTPDBG] ACK options" & vbCrLf)
                 ' An OACK is answered as block 0. With both counters at 0, the match branch below
@@ -331,7 +323,7 @@ Partial Public Class Form1
                     printText("[TFTP   ] Rcvd blk: " & Format(blcntCurrent, "00000") & vbCrLf)
                 End If
 
-                If (rcvBuffer(1) <> 6) Then
+                If (rcvBuffer(1) <> Opcodes.OAck) Then
                     ' Through the module, a short packet loses 4 more bytes here, so iRecv - 8
                     ' bytes reach the file instead of iRecv - 4.
                     If (iRecv < octets + 4) AndAlso Not debugWiFi Then
@@ -364,7 +356,7 @@ Partial Public Class Form1
 
             ' OACK replies skip the end-of-transfer check. The branch below reads the next packet
             ' and jumps past the second read, so each pass receives exactly once.
-            If rcvBuffer(1) <> 6 Then
+            If rcvBuffer(1) <> Opcodes.OAck Then
 
                 ' A data packet shorter than octets + 4 ends the transfer. With octets = 512, a
                 ' 516-byte packet continues and a 100-byte one is the last.
@@ -449,8 +441,8 @@ skip:
         Dim destination As Net.IPEndPoint
         Dim pageNr As Integer
         Dim lastPageNr As Integer = 0
-        Dim maxRetries As Integer
-        Dim curRetries As Integer = 0
+        Dim dupAckRepeats As Integer
+        Dim lastAckNr As Integer = 0
         Dim retryCnt As Integer = 0
         Dim stopTickCnt As Double
         Dim startTickCnt As Double
@@ -458,7 +450,7 @@ skip:
         ReDim dataBuffer(octets)
 
         totalBytesSent = 0
-        maxRetries = 0
+        dupAckRepeats = 0
 
         appCancel = False
         destination = New Net.IPEndPoint(Net.IPAddress.Parse(serverAddr), Me.serverPort)
@@ -503,13 +495,13 @@ skip:
             If appCancel Then
                 Exit Do
             End If
-            If (rcvBuffer(1) = 5) Then    'ERROR pkt
+            If (rcvBuffer(1) = Opcodes.Err) Then    'ERROR pkt
                 If (debugWiFi) Then
                     closeSocket(socket)
                 End If
                 fs.Close()
                 displayText("Error: ")
-                displayText(((rcvBuffer(2) * 256 And 65280) + rcvBuffer(3)).ToString + "," + System.Text.Encoding.ASCII.GetString(rcvBuffer, 4, rcvBuffer.Length - 5).Trim.ToString)
+                displayText(((rcvBuffer(2) * 256 And 65280) + rcvBuffer(3)).ToString + "," + System.Text.Encoding.ASCII.GetString(rcvBuffer, 4, rcvBuffer.Length - 5).Trim)
                 displayText(vbCrLf)
                 Exit Do
             End If
@@ -518,7 +510,7 @@ skip:
             pageNr = (rcvBuffer(2) * 256 And 65280) + rcvBuffer(3)
             ' The first ACK after the write request is block 0, or an option acknowledgement (OACK)
             ' when the server takes the blksize option. It matches lastPageNr = 0 and sends block 1.
-            If ((rcvBuffer(1) = 4 And pageNr = lastPageNr) Or (rcvBuffer(1) = 6 And lastPageNr = 0)) Then 'ACK pkt
+            If ((rcvBuffer(1) = Opcodes.Ack And pageNr = lastPageNr) Or (rcvBuffer(1) = Opcodes.OAck And lastPageNr = 0)) Then 'ACK pkt
                 ' ackRecv limits retryCnt to one increment per run of duplicate ACKs; a matching
                 ' ACK clears it.
                 If (ackRecv) Then
@@ -535,14 +527,14 @@ skip:
                 If (debugBLK) Then
                     printText(" Sent blk: " & Format(lastPageNr, "00000") & vbCrLf)
                 End If
-                ' curRetries holds the block number of the last handled ACK, so an equal ACK
+                ' lastAckNr holds the block number of the last handled ACK, so an equal ACK
                 ' arriving next counts as a repeat of the same duplicate.
-                curRetries = pageNr
+                lastAckNr = pageNr
             Else
                 If (debugBLK) Then
                     printText("oc = " + Hex(rcvBuffer(1)) + " rc = " & retryCnt & ", hb = " & Hex(rcvBuffer(2)) & ", lb = " & Hex(rcvBuffer(3)) & ", r = " & pageNr & ", p = " & lastPageNr & vbCrLf)
                 End If
-                If (rcvBuffer(1) = 4) Then
+                If (rcvBuffer(1) = Opcodes.Ack) Then
                     errNo = pageNr - lastPageNr
 
                     ' An ACK more than one ahead of lastPageNr steps the counter back by one. No
@@ -550,18 +542,18 @@ skip:
                     If (errNo > 1) Then 'Lost pkt. Server requesting old pkt
                         lastPageNr = lastPageNr - 1
                         displayText("[TFTP   ] Timeout occured!" & vbCrLf)
-                        curRetries = lastPageNr
+                        lastAckNr = lastPageNr
                     ElseIf (errNo < 0) Then 'Duplicate ack
                         ' The same duplicate seen again. The block is resent only on the second
-                        ' repeat, when maxRetries > 1, and then the count restarts.
-                        If (curRetries = pageNr) Then
+                        ' repeat, when dupAckRepeats > 1, and then the count restarts.
+                        If (lastAckNr = pageNr) Then
                             printText("[TFTP   ] Duplicate ACK receieved!" & vbCrLf)
                             If Not ackRecv Then
                                 ackRecv = True
                                 retryCnt += 1
                             End If
-                            maxRetries += 1
-                            If (maxRetries > 1) Then
+                            dupAckRepeats += 1
+                            If (dupAckRepeats > 1) Then
                                 lastPageNr = pageNr + 1
                                 ' dataBuffer still holds the last block read, so the resend sends
                                 ' that data as block pageNr + 1. The two match when the ACK is one
@@ -569,8 +561,8 @@ skip:
                                 dataPacket = CreateDataPacket(lastPageNr, dataBuffer)
                                 sendtoSocket(socket, dataPacket, dataPacket.Length, Net.Sockets.SocketFlags.None, destination)
                                 displayText("[TFTP   ] Resent blk: " & Format(lastPageNr, "00000") & vbCrLf)
-                                curRetries = pageNr
-                                maxRetries = 0
+                                lastAckNr = pageNr
+                                dupAckRepeats = 0
                             End If
                             ' Offsets the add of dataPacket.Length - 4 after this If on the same
                             ' pass.
@@ -578,7 +570,7 @@ skip:
                         Else
                             ' A first duplicate for a new block number: resend at once and restart
                             ' the repeat count.
-                            maxRetries = 0
+                            dupAckRepeats = 0
                             If (Not ackRecv) Then
                                 ackRecv = True
                                 retryCnt += 1
@@ -589,7 +581,7 @@ skip:
                             sendtoSocket(socket, dataPacket, dataPacket.Length, Net.Sockets.SocketFlags.None, destination)
                             displayText("[TFTP   ] Resent blk: " & Format(lastPageNr, "00000") & vbCrLf)
                             totalBytesSent -= (dataPacket.Length - 4)
-                            curRetries = pageNr
+                            lastAckNr = pageNr
                         End If
 
                     End If
@@ -671,7 +663,7 @@ skip:
         Dim packet(data.Length + 3) As Byte
         packet(0) = 0
 
-        packet(1) = 3
+        packet(1) = Opcodes.Data
         ' Block number, big-endian, low 16 bits only: 300 becomes 0x01, 0x2C and 65536 becomes 0.
         packet(2) = (blockNr And 65280) >> 8
         packet(3) = (blockNr And 255)

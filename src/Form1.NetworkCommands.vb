@@ -4,21 +4,10 @@ Imports System.IO
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    'string variable for wifi parameters
-
-
-    'integer variables for sending parameters
-
-    'integer variables for command parameters
-
-    'boolean variables for application parameters
-
     'integer indicator of cmd/data mode
     'CMDMODE = 0 : data
     'CMDMODE = 1 : cmd mode - single command
     'CMDMODE = 2 : cmd mode - multiple commands
-
-    'set when HID device is detected
 
 
     ''' <summary>
@@ -592,7 +581,7 @@ Done1:
                         Thread.Sleep(2)
 
                         totalbytesize = totalbytesize + chunkbytesize
-                        milliseconds_total = milliseconds_total + CLng(milliseconds_after - milliseconds_before)
+                        milliseconds_total = milliseconds_total + (milliseconds_after - milliseconds_before)
 
                     End While
 

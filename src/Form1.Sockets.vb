@@ -3,16 +3,6 @@ Imports System.Net.Sockets
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region "Global Variables"
-
-    'User Input
-
-    'TFTP Server Settings (for Transfer)
-
-    'Web Server Settings
-
-#End Region
-
 #Region "TFTP Client"
 
     ''' <summary>
@@ -23,7 +13,7 @@ Partial Public Class Form1
 
         Dim ack(17) As Byte
         ack(0) = 0
-        ack(1) = 4
+        ack(1) = Opcodes.Ack
         ack(2) = CByte((blockNr And &HFF00) >> 8)
         ack(3) = CByte(blockNr And &HFF)
         For i As Int16 = 4 To 17
@@ -39,7 +29,7 @@ Partial Public Class Form1
     Private Sub ConnectToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ConnectToolStripMenuItem2.Click
         ' Settings are saved before the host interface is checked, so they persist even when the
         ' connect is refused.
-        My.Settings.TFTPSERVERADDR = serverAddr.ToString
+        My.Settings.TFTPSERVERADDR = serverAddr
         My.Settings.TFTPSERVERPORT = serverPort.ToString
         My.Settings.TFTPLFP = localPath
         My.Settings.TFTPLFN = localFile
@@ -56,7 +46,7 @@ Partial Public Class Form1
             End If
         End If
 
-        ' P6=0 is sent first and P6=1 last, and Disconnect sends only P6=0. Every setting in
+        ' P6=0 is sent after S2 and P6=1 last, and Disconnect sends only P6=0. Every setting in
         ' between is sent while P6 is 0.
         sendCMDBlocking("S2=5000", cmdTimeout)
         sendCMDBlocking("P6=0", cmdTimeout)
@@ -180,7 +170,7 @@ Partial Public Class Form1
         Else
             ' The upper bound is the plain sum, so this buffer holds one byte more than the sum.
             ' With octets = 512 that is 2 + 518 + 8 + 1 = 529 bytes.
-            Dim buffer((rcvhdr + rcvbufsize + rcvend) - 0) As Byte
+            Dim buffer(rcvhdr + rcvbufsize + rcvend) As Byte
             Dim rlen As Integer
             If (wsDbgMsg) Then
                 sendCMDBlocking("P?", cmdTimeout)
@@ -278,12 +268,12 @@ Partial Public Class Form1
 
     Public Function acceptSocket(ByRef skt As Socket) As Socket
         Dim rcvBuf(1024) As Byte 'Receive Buffer
-        Dim sndResult As String = "" 'Result of RCV
-        Dim tmpdata As String = "" 'Temp Storage
+        Dim rcvResult As String = "" 'Result of RCV
+        Dim acceptMatch As String = "" 'text rcvBlocking waits for
         Dim breakLoop As Integer = 0 'Wait until true
-        Dim needle As String = "" 'Match = stop rcvBlocking
+        Dim rcvText As String = "" 'text read by rcvBlocking
         Dim fmtCnt As Integer
-        Dim rcvTimeout As Integer
+        Dim peerChanged As Integer
 
         ' When DoStop is set the caller gets its own socket back untouched.
         If (DoStop) Then
@@ -329,7 +319,7 @@ Partial Public Class Form1
                 rcvByteCount = rcvDataBlocking("P?", rcvBuf)
                 ' Code page 437 maps each byte to one character, so the string length equals
                 ' rcvByteCount.
-                sndResult = System.Text.Encoding.GetEncoding(437).GetString(rcvBuf, 0, rcvByteCount)
+                rcvResult = System.Text.Encoding.GetEncoding(437).GetString(rcvBuf, 0, rcvByteCount)
                 If (Not wsHideP7) Then
                     performanceDisplay = False
                 End If
@@ -337,10 +327,10 @@ Partial Public Class Form1
                 If (cmdmode = 1) Then
 
                     'Accepted,192.168.226.144,63153,,
-                    remoteEPaddr = strToken(sndResult, ",", 2)
-                    remoteEPport = strToken(sndResult, ",", 5)
+                    remoteEPaddr = strToken(rcvResult, ",", 2)
+                    remoteEPport = strToken(rcvResult, ",", 5)
 
-                Else 'cmdmode = 0
+                Else 'cmdmode <> 1
 
                     'AT+S.STS=7
                     '+S...-S.STS=7
@@ -350,12 +340,12 @@ Partial Public Class Form1
                     'Accepted
                     'Client: 192.168.11.40:48811
                     ' Server: 192.168.11.13:80
-                    remoteEPaddr = strToken(sndResult, ":", 3)
+                    remoteEPaddr = strToken(rcvResult, ":", 3)
                     remoteEPaddr = remoteEPaddr.Replace(" ", "")
                     ' Substring(1, Length - 11) throws when the token, after spaces are removed,
                     ' is shorter than 11 characters.
                     remoteEPaddr = remoteEPaddr.Substring(1, remoteEPaddr.Length - 11)
-                    remoteEPport = strToken(sndResult, ":", 6)
+                    remoteEPport = strToken(rcvResult, ":", 6)
                     remoteEPport = remoteEPport.Replace(" ", "")
                     ' Substring(1, Length - 18) throws when the token, after spaces are removed,
                     ' is shorter than 18 characters.
@@ -368,11 +358,11 @@ Partial Public Class Form1
                 rtr = False
 
                 If (hostif = "UART") Then
-                    tmpdata = "Accepted," & vbCrLf & "> "
+                    acceptMatch = "Accepted," & vbCrLf & "> "
                     fmtCnt = 2
 
                 ElseIf (hostif = "HID") Then
-                    tmpdata = "Accepted"
+                    acceptMatch = "Accepted"
                     fmtCnt = 1
 
                 End If
@@ -395,9 +385,9 @@ Partial Public Class Form1
                             If (hostif = "UART") Then
                                 ' UART waits up to 30000 ms per attempt and HID up to 1500 ms.
                                 ' Each timeout goes round the loop again.
-                                breakLoop = rcvBlocking(tmpdata, fmtCnt, 30000, needle)
+                                breakLoop = rcvBlocking(acceptMatch, fmtCnt, 30000, rcvText)
                             ElseIf (hostif = "HID") Then
-                                breakLoop = rcvBlocking(tmpdata, fmtCnt, 1500, needle)
+                                breakLoop = rcvBlocking(acceptMatch, fmtCnt, 1500, rcvText)
                             End If
 
                             If (DoStop) Then
@@ -421,8 +411,8 @@ Partial Public Class Form1
                         End If
 
                         Dim devAccepted As String 'temp string for accept detection
-                        rcvTimeout = 0 'loop while
-                        While (rcvTimeout <> 1)
+                        peerChanged = 0 'loop while
+                        While (peerChanged <> 1)
 
                             'check buffer for accept
                             rcvByteCount = rcvDataBlocking("P?", rcvBuf)
@@ -438,7 +428,7 @@ Partial Public Class Form1
                             ' This method never updates lastRemoteIP or lastRemotePort, so a peer
                             ' counts as new only against the values those fields already hold.
                             If (remoteEPaddr <> lastRemoteIP) Or (remoteEPport <> lastRemotePort) Then
-                                rcvTimeout = 1
+                                peerChanged = 1
                             Else
                                 ' This waits wsUseAltAMPollInt milliseconds between P? polls while
                                 ' the peer matches the last one.
@@ -464,9 +454,9 @@ Partial Public Class Form1
                 End If
                 'Receive Accept Data
                 rcvByteCount = rcvDataBlocking("P?", rcvBuf)
-                sndResult = System.Text.Encoding.GetEncoding(437).GetString(rcvBuf, 0, rcvByteCount)
+                rcvResult = System.Text.Encoding.GetEncoding(437).GetString(rcvBuf, 0, rcvByteCount)
 
-                If (Not sndResult.Contains("Error")) Then
+                If (Not rcvResult.Contains("Error")) Then
 
                     ' The old PC socket is closed only when the reply has no "Error". On an error
                     ' reply the original socket is returned open and unchanged.
@@ -475,10 +465,10 @@ Partial Public Class Form1
                     If (cmdmode = 1) Then
 
                         'Accepted,192.168.226.144,63153,,
-                        remoteEPaddr = strToken(sndResult, ",", 2)
-                        remoteEPport = strToken(sndResult, ",", 5)
+                        remoteEPaddr = strToken(rcvResult, ",", 2)
+                        remoteEPport = strToken(rcvResult, ",", 5)
 
-                    Else 'cmdmode = 0
+                    Else 'cmdmode <> 1
 
                         'AT+S.STS=7
                         '+S...-S.STS=7
@@ -488,10 +478,10 @@ Partial Public Class Form1
                         'Accepted
                         'Client: 192.168.11.40:48811
                         ' Server: 192.168.11.13:80
-                        remoteEPaddr = strToken(sndResult, ":", 3)
+                        remoteEPaddr = strToken(rcvResult, ":", 3)
                         remoteEPaddr = remoteEPaddr.Replace(" ", "")
                         remoteEPaddr = remoteEPaddr.Substring(1, remoteEPaddr.Length - 11)
-                        remoteEPport = strToken(sndResult, ":", 6)
+                        remoteEPport = strToken(rcvResult, ":", 6)
                         remoteEPport = remoteEPport.Replace(" ", "")
                         remoteEPport = remoteEPport.Substring(1, remoteEPport.Length - 18)
 

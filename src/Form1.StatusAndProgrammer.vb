@@ -295,7 +295,7 @@ Partial Public Class Form1
         Dim fpath As String
         Dim OPENOCD_SW_VER As String
         Dim manual_crc As String
-        Dim fname As String
+        Dim fileFilter As String
         Dim toolDir As String = ""
         Dim tmp As String
         Dim dlgResult As DialogResult
@@ -309,7 +309,7 @@ Partial Public Class Form1
         my_app_addr = FlashAddrToolStripTextBox.Text
 
 
-        fname = ""
+        fileFilter = ""
         manual_crc = ""
         OPENOCD_SW_VER = ""
 
@@ -337,23 +337,23 @@ Partial Public Class Form1
             cfg_prefix = "stm32f1x"
             tmp = "Detected a ISM4319-M3-L44 module." & CrLf & CrLf
             printText(tmp)
-            fname = "M3 Bin files|*-M3-*.bin;*_M3_*.bin"
+            fileFilter = "M3 Bin files|*-M3-*.bin;*_M3_*.bin"
         ElseIf (mcu = "2x") Then
             cfg_prefix = "stm32f2x"
             tmp = "Detected a ISM4319-M3G-L44 or ISM43362-M3G-L44 module." & CrLf & CrLf
             printText(tmp)
-            fname = "M3G Bin files|*-M3G-*.bin;*_M3G_*.bin"
+            fileFilter = "M3G Bin files|*-M3G-*.bin;*_M3G_*.bin"
         ElseIf (mcu = "4x") Then
             cfg_prefix = "stm32f4x"
             tmp = "Detected a ISM43341-M4G-L44 module." & CrLf & CrLf
             printText(tmp)
-            fname = "M4G Bin files|*-M4G-*.bin;*_M4G_*.bin"
+            fileFilter = "M4G Bin files|*-M4G-*.bin;*_M4G_*.bin"
 
         ElseIf (mcu = "41x") Then
             cfg_prefix = "stm32f4x"
             tmp = "Detected a ISM4343-WBM-L151." & CrLf & CrLf
             printText(tmp)
-            fname = "WBM Bin files|*43-WBM-*.bin;*43_WBM_*.bin"
+            fileFilter = "WBM Bin files|*43-WBM-*.bin;*43_WBM_*.bin"
 
         ElseIf (mcu = "4390x") Then
             cfg_prefix = "bcm4390x"
@@ -361,10 +361,10 @@ Partial Public Class Form1
             If (MsgBox("Is this a ISM43907-WxM-L170?", MsgBoxStyle.YesNo, "ISM4390x") = MsgBoxResult.Yes) Then
                 displayText("ISM43907-WxM-L170 module." & CrLf & CrLf)
                 manual_crc = "ISM43907_WM_L170-SoC.43909"
-                fname = "WxM Bin files|*7-W*M-*.bin;*7_W*M_*.bin"
+                fileFilter = "WxM Bin files|*7-W*M-*.bin;*7_W*M_*.bin"
             Else
                 displayText("ISM43903-R48-L54 module." & CrLf & CrLf)
-                fname = "R48 Bin files|*-R48-*.bin;*_R48_*.bin"
+                fileFilter = "R48 Bin files|*-R48-*.bin;*_R48_*.bin"
                 manual_crc = "ISM43903_R48_L54-SoC.43909"
             End If
            
@@ -390,7 +390,7 @@ Partial Public Class Form1
         Using openFD = New OpenFileDialog
             ' All Files is appended so an image outside the module's naming pattern can still be
             ' chosen.
-            openFD.Filter = fname & "|All Files(*.*)|*.*"
+            openFD.Filter = fileFilter & "|All Files(*.*)|*.*"
             dlgResult = openFD.ShowDialog
 
 
@@ -474,7 +474,7 @@ Partial Public Class Form1
                     If (jtagDebug = True) Then
                         tmp = info & CrLf
                         printText(tmp)
-                        tmp = "Exit code = " & CStr(p.ExitCode) & CrLf
+                        tmp = "Exit code = " & p.ExitCode & CrLf
                         printText(tmp)
                     End If
 
@@ -493,7 +493,7 @@ Partial Public Class Form1
 
                 Finally
                     If (p IsNot Nothing) Then
-                        CType(p, IDisposable).Dispose()
+                        p.Dispose()
                     End If
                 End Try
 
