@@ -24,21 +24,9 @@ Partial Public Class Form1
 
         Try
 
-            ' ***
-            ' API function: HidD_GetAttributes
-
-            ' Purpose: retrieves a HIDD_ATTRIBUTES structure containing the Vendor ID,
-            ' Product ID, and Product Version Number for a device.
-
-            ' Accepts: a handle to the device.
-
-            ' Returns: the structure filled with information about the device.
-            ' Function returns true if successful, false if not.
-            ' ***
-
             Dim deviceInterfaceId As System.Guid
-            ' The search loop stops when count reaches devicePathName.Length, so that length, not
-            ' the number of attached devices, bounds how many paths are tried.
+            ' FindDeviceFromGuid replaces the array with one path per attached device, so each is
+            ' tried at most once.
             Dim devicePathName() As String = New String(127) {}
             Dim myProductId As Int32
             Dim myVendorId As Int32
@@ -53,8 +41,8 @@ Partial Public Class Form1
 
             ' Open a handle to the device.
 
-            ' The following code uses the vendor and product ID assigned by Windows when the
-            ' HID USB device was installed.
+            ' The vendor and product IDs looked for are read, as hex, from the HID menu's VID
+            ' and PID boxes.
 
             myVendorId = Int32.Parse(ToolStripTextBox1.Text, System.Globalization.NumberStyles.AllowHexSpecifier)
             ' AllowHexSpecifier accepts bare hex digits only, with no "0x" or "&H" prefix; for
@@ -73,7 +61,7 @@ Partial Public Class Form1
                 printText("  GUID for system HIDs: " + deviceInterfaceId.ToString)
 
             Else
-                Dim mystring = MyDebugging.ResultOfAPICall("GetHidGuid")
+                MyDebugging.ResultOfAPICall("GetHidGuid")
             End If
 
             ' ***
@@ -128,7 +116,7 @@ Partial Public Class Form1
                         printText("  Returned handle: " + hidHandle.ToString + vbCrLf)
 
                     Else
-                        Dim mystring = MyDebugging.ResultOfAPICall("CreateFile")
+                        MyDebugging.ResultOfAPICall("CreateFile")
                     End If
 
                     If (Not (hidHandle.IsInvalid)) Then
@@ -288,7 +276,7 @@ Partial Public Class Form1
                         If MyHid.Capabilities.InputReportByteLength > 0 Then
 
                             ' Allocate memory for the report.
-                            Array.Resize(inputReportBuffer, CInt(MyHid.Capabilities.InputReportByteLength))
+                            Array.Resize(inputReportBuffer, MyHid.Capabilities.InputReportByteLength)
 
                             ' Create a FileStream object for Input reports.
                             Try
@@ -306,7 +294,7 @@ Partial Public Class Form1
 
                             ' Allocate memory for the report.                    
 
-                            Array.Resize(outputReportBuffer, CInt(MyHid.Capabilities.OutputReportByteLength))
+                            Array.Resize(outputReportBuffer, MyHid.Capabilities.OutputReportByteLength)
 
                         End If
 
@@ -361,9 +349,6 @@ Partial Public Class Form1
     End Sub
 
     Public Function writeData(ByVal outputBuffer() As Byte, ByVal offset As Integer, ByVal length As Integer) As Boolean
-        Dim bytesRead As Long
-        bytesRead = 0
-
         Dim success As Boolean
         ' Write a report to the device.
         success = False
@@ -466,8 +451,6 @@ Partial Public Class Form1
                 hidHandle.Close()
             End If
         End If
-
-        ' The next time the Timer event fires, nothing will happen.
 
         myDeviceDetected = False
 
@@ -699,14 +682,12 @@ Partial Public Class Form1
     Private Sub InternalBootloaderToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InternalBootloaderToolStripMenuItem.Click
 
         Dim parsedData As String
-        Dim i As Integer
-        i = 0
         ' inArr(256) declares 257 bytes, indices 0 to 256.
         Dim inArr(256) As Byte
         ' This handler has no hostif or port guard, unlike the other command handlers.
         rtr = True
         displayText("Checking device compatiblility..." & vbCrLf)
-        i = rcvDataBlocking("I?", inArr)
+        rcvDataBlocking("I?", inArr)
         ' The whole buffer is decoded, so unused zero bytes appear as NUL characters in the text.
         displayText(System.Text.Encoding.ASCII.GetString(inArr) & vbCrLf)
 
@@ -747,9 +728,9 @@ Partial Public Class Form1
         sendCMDBlocking("Z5", cmdTimeout)
     End Sub
     Private Sub ToolStripTextBox7_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToolStripTextBox7.KeyPress
-        ' Enter (Chr(13)) sends the command, and e.Handled keeps the key from being processed
+        ' Enter (Keys.Return) sends the command, and e.Handled keeps the key from being processed
         ' further by the text box.
-        If (e.KeyChar = Chr(13)) Then
+        If (e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Return)) Then
             e.Handled = True
 
             If ((hostif = "UART") AndAlso Not SerialPort1.IsOpen) Then
@@ -766,7 +747,7 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub VIDPIDToolStripTextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles VIDPIDToolStripTextBox.KeyPress
-        If (e.KeyChar = Chr(13)) Then
+        If (e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Return)) Then
             e.Handled = True
 
             If ((hostif = "UART") AndAlso Not SerialPort1.IsOpen) Then
@@ -782,7 +763,7 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub ToolStripTextBox3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToolStripTextBox3.KeyPress
-        If (e.KeyChar = Chr(13)) Then
+        If (e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Return)) Then
             e.Handled = True
 
             If ((hostif = "UART") AndAlso Not SerialPort1.IsOpen) Then
@@ -799,7 +780,7 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub ToolStripTextBox5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToolStripTextBox5.KeyPress
-        If (e.KeyChar = Chr(13)) Then
+        If (e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Return)) Then
             e.Handled = True
 
             If ((hostif = "UART") AndAlso Not SerialPort1.IsOpen) Then
@@ -884,7 +865,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ToolStripTextBox9_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToolStripTextBox9.KeyPress
-        If (e.KeyChar = Chr(13)) Then
+        If (e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Return)) Then
             e.Handled = True
 
             If ((hostif = "UART") AndAlso Not SerialPort1.IsOpen) Then

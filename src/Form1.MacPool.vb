@@ -282,7 +282,7 @@ Partial Public Class Form1
         If (MACaddr + 1 <= lmac) Then
             printError("[PRGMMAC] MAC Error please contect Pellemex ")
             displayText("[DBGMAC] Current = " & phyAddr(0) & " Last = " & lastMac & vbCrLf)
-            displayText("[DBGMAC] Calc = " & MACaddr + 0 & " Last = " & lmac & vbCrLf)
+            displayText("[DBGMAC] Calc = " & MACaddr & " Last = " & lmac & vbCrLf)
             str = "0"
         Else
             readMac = ""
@@ -333,7 +333,7 @@ Partial Public Class Form1
         Dim SNmac1 As Long
         Dim SNmac2 As Long
         Dim SNmac As Long
-        Dim NumMAC As Long
+        Dim rangeEnd As Long
         Dim mac As String
         Dim lastMac As String
         Dim lmac As Integer
@@ -342,7 +342,7 @@ Partial Public Class Form1
         Dim time As Double
         Dim hMAC As String
         Dim z As String
-        Dim KB As Long
+        Dim rangeSize As Long
 
         Dim parser As Microsoft.VisualBasic.FileIO.TextFieldParser = New Microsoft.VisualBasic.FileIO.TextFieldParser("mac.cvs")
         Dim rows As String() = Nothing
@@ -375,11 +375,11 @@ Partial Public Class Form1
         SNmac1 = Convert.ToInt32(phyAddr2(1).Substring(phyAddr2(1).Length - (5), 2), 16)
         SNmac2 = Convert.ToInt32(phyAddr2(1).Substring(phyAddr2(1).Length - (8), 2), 16)
 
-        NumMAC = (SNmac2 * 65536) + (SNmac1 * 256) + SNmac0
+        rangeEnd = (SNmac2 * 65536) + (SNmac1 * 256) + SNmac0
 
-        ' KB is the range end minus the range start. Example: start 00:10:00 (4096) and end
-        ' 00:13:E7 (5095) give KB = 999, so the 5% warning starts above Int(5095 - 49.95) = 5045.
-        KB = NumMAC - SNmac
+        ' rangeSize is the range end minus the range start. Example: start 00:10:00 (4096) and end
+        ' 00:13:E7 (5095) give rangeSize = 999, so the 5% warning starts above Int(5095 - 49.95) = 5045.
+        rangeSize = rangeEnd - SNmac
 
         displayText("[PRGMMAC] started" & vbCrLf & "> ")
 
@@ -414,7 +414,7 @@ Partial Public Class Form1
         If MACaddr <= lmac Then
             printError("[PRGMMAC] MAC Error please contect Pellemex ")
             displayText("[DBGMAC] Current = " & phyAddr(0) & " Last = " & lastMac & vbCrLf)
-            displayText("[DBGMAC] Calc = " & MACaddr + 0 & " Last = " & lmac & vbCrLf)
+            displayText("[DBGMAC] Calc = " & MACaddr & " Last = " & lmac & vbCrLf)
             str = "0"
         Else
             ' A stored next address below the range start is raised to the start. Both branches
@@ -466,14 +466,14 @@ Partial Public Class Form1
             'Write to mac.cvs
             writeMAC = 1
 
-            ' These tests use the advanced value, so NumMAC + 1 means the address just assigned
+            ' These tests use the advanced value, so rangeEnd + 1 means the address just assigned
             ' was the range end itself. Past that, mac.cvs and the OTP file are left as they are
             ' and zeros are returned.
-            If MACaddr = NumMAC + 1 Then
+            If MACaddr = rangeEnd + 1 Then
                 displayText("[PRGMMAC] ***** Last MAC addresses! *****" & vbCrLf & "> ")
-            ElseIf MACaddr > Int(NumMAC - (KB * 0.05)) And MACaddr < NumMAC + 1 Then
+            ElseIf MACaddr > Int(rangeEnd - (rangeSize * 0.05)) And MACaddr < rangeEnd + 1 Then
                 displayText("[PRGMMAC] ***** Warning less than 5% of MAC addresses left! *****" & vbCrLf & "> ")
-            ElseIf MACaddr > NumMAC + 1 Then
+            ElseIf MACaddr > rangeEnd + 1 Then
                 writeMAC = 0
                 displayText("[PRGMMAC] ***** No MAC addresses left! *****" & vbCrLf & "> ")
                 mac = "00:00:00:00:00:00"
@@ -517,7 +517,7 @@ getNextMAC_pass:
         time = GetTickCount()
 
         Do While (FileInUse("mac_used.cvs"))
-            ' On timeout mac is left as passed in. Callers pass Nothing, so cnvtMAC then throws.
+            ' On timeout mac is left as passed in. Callers that pass Nothing then throw in cnvtMAC.
             If GetTickCount() - time > 30000 Then
                 Form10.printError("mac_used.cvs locked!")
                 Exit Sub

@@ -203,7 +203,7 @@ Partial Public Class Form1
         Dim mact_f As String
         Dim exitcode As Integer
         Dim moduleType As String
-        Dim retProd As String
+        Dim nextMac As String
         Dim macField() As String = Nothing
 
         Dim data(256) As Byte
@@ -264,7 +264,7 @@ Partial Public Class Form1
         displayText(vbCrLf & "Programming MAC address " & mact & " in OTP" & vbCrLf)
 
         mact_f = Microsoft.VisualBasic.Right("00000" & Hex(mactmp), 6)
-        retProd = "C4:7F:51:" & mact_f.Substring(0, 2) & ":" & mact_f.Substring(2, 2) & ":" & mact_f.Substring(4, 2)
+        nextMac = "C4:7F:51:" & mact_f.Substring(0, 2) & ":" & mact_f.Substring(2, 2) & ":" & mact_f.Substring(4, 2)
 
         ' 16777216 is 2^24, the whole space under the fixed C4:7F:51 prefix. 15938355 is 95% of
         ' it.
@@ -280,7 +280,7 @@ Partial Public Class Form1
         ' The pool is advanced before the dialog, the OTP write and the script. A cancelled or
         ' failed unit still uses up this address.
         txtWriter = My.Computer.FileSystem.OpenTextFileWriter("mac.cvs", False)
-        txtWriter.WriteLine(retProd & "," & macTbl(1))
+        txtWriter.WriteLine(nextMac & "," & macTbl(1))
         txtWriter.Close()
 
         Using ofdAPK As New OpenFileDialog
@@ -440,9 +440,8 @@ skipreprogram:
 
         If atcmdset = -1 Then
             displayText("Checking product AT Command Set..." & vbCrLf)
-            Dim rdata As String
             Dim retProd As String
-            rdata = rcvDataBlocking("I?", data)
+            rcvDataBlocking("I?", data)
             displayText(System.Text.Encoding.ASCII.GetString(data) & vbCrLf)
             retProd = strToken(System.Text.Encoding.ASCII.GetString(data), ",", 2)
             If retProd.Contains(".SE") Then
@@ -512,7 +511,7 @@ skipreprogram:
         Next
 
         ' Example: 18 bytes gives "PW=18".
-        cmd = cmd & "=" & ab.Length + 0
+        cmd = cmd & "=" & ab.Length
 
         sendDataBytesBlocking(cmd, ab, cmdTimeout)
     End Sub
@@ -589,7 +588,6 @@ skipreprogram:
         Dim tRx As New System.ComponentModel.BackgroundWorker()
         Dim tTx As New System.ComponentModel.BackgroundWorker()
         Dim data(2048) As Byte
-        Dim e1 As Integer = 0
 
         ' With nothing selected, SelectedIndex is -1 and mode becomes "0".
         mode = CType(ToolStripComboBox2.SelectedIndex + 1, String)
@@ -597,7 +595,7 @@ skipreprogram:
         If atcmdset = -1 Then
             displayText("Checking product AT Command Set..." & vbCrLf)
             Dim retProd As String
-            e1 = rcvDataBlocking("I?", data)
+            rcvDataBlocking("I?", data)
             displayText(System.Text.Encoding.ASCII.GetString(data) & vbCrLf)
             retProd = strToken(System.Text.Encoding.ASCII.GetString(data), ",", 2)
             If retProd.Contains(".SE") Then

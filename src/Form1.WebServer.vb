@@ -16,7 +16,7 @@ Partial Public Class Form1
         Dim rtv As Integer
         Dim rtv2 As Integer
         Dim rba(256) As Byte
-        Dim remoteEndPoint As IPEndPoint = Nothing
+        Dim localEndPoint As IPEndPoint = Nothing
         Dim listenerSocket As System.Net.Sockets.Socket
         Dim rth As String
         Dim scStr As String
@@ -78,7 +78,7 @@ Partial Public Class Form1
             ' A malformed address, or Nothing when strToken finds too few fields, throws here. The
             ' message is shown and the server does not start. The settings below are saved only
             ' after the address has parsed.
-            remoteEndPoint = New IPEndPoint(IPAddress.Parse(webServerAddr), webServerPort)
+            localEndPoint = New IPEndPoint(IPAddress.Parse(webServerAddr), webServerPort)
         Catch ex As Exception
             MsgBox(ex.Message)
             Exit Sub
@@ -91,9 +91,9 @@ Partial Public Class Form1
         ' from the previous run.
         DoStop = False
         firstAccept = True
-        rcvhdr = 0
+        rcvhdr = webRcvHdr
         rcvbufsize = webRcvBufSize
-        rcvend = 0
+        rcvend = webRcvEnd
         scmode = 0
         ' These start values mean the first real peer reported always counts as new in the polling
         ' loop.
@@ -102,16 +102,16 @@ Partial Public Class Form1
 
         'Open listener socket
         listenerSocket = Nothing
-        With remoteEndPoint
+        With localEndPoint
             openSocket(listenerSocket, .Address, SocketType.Stream, ProtocolType.Tcp)
         End With
         receivetimeoutSocket(listenerSocket, wbsRcvTimeout)
 
         If debugWiFi Then
             Try
-                bindSocket(listenerSocket, remoteEndPoint)
+                bindSocket(listenerSocket, localEndPoint)
             Catch ex As Exception
-                MsgBox(vbNewLine & wsAppString & "Bind error: " & ex.Message.ToString & " " & remoteEndPoint.Address.ToString() & ":" & remoteEndPoint.Port, MsgBoxStyle.Critical)
+                MsgBox(vbNewLine & wsAppString & "Bind error: " & ex.Message & " " & localEndPoint.Address.ToString() & ":" & localEndPoint.Port, MsgBoxStyle.Critical)
                 closeSocket(listenerSocket)
                 Exit Sub
             End Try
@@ -122,7 +122,7 @@ Partial Public Class Form1
         Try
             listenSocket(listenerSocket, wsBacklog)
         Catch ex As Exception
-            MsgBox(vbNewLine & wsAppString & "Listen error: " & ex.Message.ToString, MsgBoxStyle.Critical)
+            MsgBox(vbNewLine & wsAppString & "Listen error: " & ex.Message, MsgBoxStyle.Critical)
             closeSocket(listenerSocket)
             Exit Sub
         End Try
@@ -227,13 +227,13 @@ Partial Public Class Form1
                 closeSocketHandle()
             Else
                 If debugWiFi Then
-                    printText(vbNewLine & wsAppString.ToString + "Servering page to " & acceptedSocket.RemoteEndPoint.ToString & vbNewLine)
+                    printText(vbNewLine & wsAppString + "Servering page to " & acceptedSocket.RemoteEndPoint.ToString & vbNewLine)
                 ElseIf performanceDisplay Then
                     performanceDisplay = False
-                    printText(wsAppString.ToString + "Servering page to " & remoteEPaddr & ":" & remoteEPport & vbNewLine)
+                    printText(wsAppString + "Servering page to " & remoteEPaddr & ":" & remoteEPport & vbNewLine)
                     performanceDisplay = True
                 Else
-                    printText(wsAppString.ToString + "Servering page to " & remoteEPaddr & ":" & remoteEPport & vbNewLine)
+                    printText(wsAppString + "Servering page to " & remoteEPaddr & ":" & remoteEPport & vbNewLine)
                 End If
 
                 Dim args = New ServerArgsType
@@ -366,7 +366,7 @@ Partial Public Class Form1
         Dim buf As String = ""
         For i = 0 To str.Length - 1
             a = Asc(str.Substring(i, 1))
-            buf += System.Convert.ToString(a, 16).ToString.PadLeft(2, "0").PadRight(3, " ").ToUpper
+            buf += System.Convert.ToString(a, 16).PadLeft(2, "0").PadRight(3, " ").ToUpper
         Next i
         str2hex = buf
     End Function
@@ -380,18 +380,16 @@ Partial Public Class Form1
         Dim buf As String = ""
         For i = bastart To baLen - 1
             a = (barray(i))
-            buf += System.Convert.ToString(a, 16).ToString.PadLeft(2, "0").PadRight(3, " ")
+            buf += System.Convert.ToString(a, 16).PadLeft(2, "0").PadRight(3, " ")
         Next i
         barray2hex = buf
     End Function
 
     Private Sub ConfigureToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ConfigureToolStripMenuItem2.Click
-        Dim r As Integer
-
         Form8.TextBox1.Text = pingTarget
         Form8.ComboBox1.SelectedItem = pingRepeat
         Form8.ComboBox2.SelectedItem = pingDelay
-        r = Form8.ShowDialog(Me)
+        Form8.ShowDialog(Me)
 
         ' The host interface is checked after the dialog closes, so the dialog always opens. No
         ' command is sent unless the port is open or the HID device is detected.
@@ -450,13 +448,11 @@ Partial Public Class Form1
     Private Sub BCM9WCD1EVAl1LToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BCM9WCD1EVAl1LToolStripMenuItem.Click
         Dim pinfo As String
         Dim dpath As String
-        Dim ammode As Int16
         Dim si As New SYSTEM_INFO
         If System.Environment.Is64BitOperatingSystem = True Then
             GetNativeSystemInfo(si)
             printText(vbNewLine & "Installing 64-bit Serial-to-USB drivers...")
-            ammode = si.wProcessorArchitecture
-            If ammode = 9 Then
+            If si.wProcessorArchitecture = 9 Then
                 dpath = Application.StartupPath + "\drivers\BCM9WCD1EVAL1\dpinst_amd64.exe"
             Else
                 dpath = Application.StartupPath + "\drivers\BCM9WCD1EVAL1\dpinst_amd64.exe"
