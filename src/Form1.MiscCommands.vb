@@ -20,7 +20,7 @@ Partial Public Class Form1
 
                 displayText("Reading text file: " & OpenFileDialog1.FileName + vbCrLf)
 
-                FileOpen(1, OpenFileDialog1.FileName, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
+                FileOpen(1, OpenFileDialog1.FileName, OpenMode.Input)
                 Do While Not EOF(1)
                     ' LineInput drops line endings, so each line gets CRLF back, and those two
                     ' characters count in the length.
@@ -34,7 +34,7 @@ Partial Public Class Form1
             End If
         Finally
             If Not OpenFileDialog1 Is Nothing Then
-                CType(OpenFileDialog1, IDisposable).Dispose()
+                OpenFileDialog1.Dispose()
             End If
         End Try
 
@@ -48,25 +48,25 @@ Partial Public Class Form1
         ' This loop runs on the UI thread. DoEvents lets the Stop handler set cr_quit, and the
         ' loop only sees it after the current pass ends.
         While (cr_quit = 0)
-            displayText(CStr(count) & ":")
-            displayText(CStr(GetTickCount()) & ":")
+            displayText(count & ":")
+            displayText(GetTickCount() & ":")
             rcvBlocking("Accepted", 1, 5000, respStr)
 
-            displayText(CStr(GetTickCount()) & ":")
+            displayText(GetTickCount() & ":")
             sendCMDBlocking("R0", 10000)
 
             sendCMDBlocking("S3=0022" + vbCr + "1234567-172.29.118.115", 10000)
             Application.DoEvents()
-            displayText(CStr(GetTickCount()) & ":")
+            displayText(GetTickCount() & ":")
             sendCMDBlocking("P5=0", 10000)
 
-            displayText(CStr(GetTickCount()) & ":")
+            displayText(GetTickCount() & ":")
             sendCMDBlocking("P1=1", 10000)
 
-            displayText(CStr(GetTickCount()) & ":")
+            displayText(GetTickCount() & ":")
             sendCMDBlocking("P2=5024", 10000)
 
-            displayText(CStr(GetTickCount()) & ":")
+            displayText(GetTickCount() & ":")
             sendCMDBlocking("P5=1", 10000)
 
             count = count + 1
@@ -153,7 +153,7 @@ Partial Public Class Form1
                 ' The address is padded to 8 hex digits, so 416 prints as "000001A0: ".
                 printText(vbCrLf & Microsoft.VisualBasic.Right("0000000" & Hex(loc), 8) & ": ")
             End If
-            printText(Microsoft.VisualBasic.Right("0" & Hex(bytes(loc)).ToString, 2) & " ")
+            printText(Microsoft.VisualBasic.Right("0" & Hex(bytes(loc)), 2) & " ")
             If ((i Mod 16) = 0) Then
                 For j = loc - 15 To loc
                     If ((bytes(j) > 31) And _

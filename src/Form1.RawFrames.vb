@@ -32,8 +32,8 @@ Partial Public Class Form1
         Dim p As Integer = 0
         Dim index As Integer = 0
         Dim byeObt As Integer = 0
-        Dim scrMacConstr As String = ""
-        Dim dstMacConstr As String = ""
+        Dim destMacConstr As String = ""
+        Dim srcMacConstr As String = ""
         Dim ipFrameType As String = ""
         Dim bcrLen As Integer = 0
         Dim ipConstr As String = ""
@@ -91,7 +91,7 @@ Partial Public Class Form1
                             rsize = serBuff.Length - bwp
                         End If
                         Array.Copy(rcvQ.Peek, 0, serBuff, bwp, rsize)          ' copy to end of waiting array
-                        buff = buff & Encoding.ASCII.GetString((rcvQ.Dequeue))
+                        buff = buff & Encoding.ASCII.GetString(rcvQ.Dequeue)
                         bwp = bwp + rsize                 ' set new end for destination array
                         Application.DoEvents()
 
@@ -107,28 +107,28 @@ Partial Public Class Form1
                             packet = ""
                             buffpktsize = buff.IndexOf(vbCrLf & "> ")
                             For loop1 = index To (buffpktsize + 3)
-                                packet = packet & Convert.ToString(serBuff(loop1), 16).PadLeft(2, "0").ToUpper & ""
+                                packet = packet & Convert.ToString(serBuff(loop1), 16).PadLeft(2, "0").ToUpper
                             Next
 
                             ' My Ether Frame processing is below
-                            scrMacConstr = scrMacConstr & Convert.ToString(serBuff(0 + index), 16).PadLeft(2, "0").ToUpper & ":"
-                            scrMacConstr = scrMacConstr & Convert.ToString(serBuff(1 + index), 16).PadLeft(2, "0").ToUpper & ":"
-                            scrMacConstr = scrMacConstr & Convert.ToString(serBuff(2 + index), 16).PadLeft(2, "0").ToUpper & ":"
-                            scrMacConstr = scrMacConstr & Convert.ToString(serBuff(3 + index), 16).PadLeft(2, "0").ToUpper & ":"
-                            scrMacConstr = scrMacConstr & Convert.ToString(serBuff(4 + index), 16).PadLeft(2, "0").ToUpper & ":"
-                            scrMacConstr = scrMacConstr & Convert.ToString(serBuff(5 + index), 16).PadLeft(2, "0").ToUpper
+                            destMacConstr = destMacConstr & Convert.ToString(serBuff(0 + index), 16).PadLeft(2, "0").ToUpper & ":"
+                            destMacConstr = destMacConstr & Convert.ToString(serBuff(1 + index), 16).PadLeft(2, "0").ToUpper & ":"
+                            destMacConstr = destMacConstr & Convert.ToString(serBuff(2 + index), 16).PadLeft(2, "0").ToUpper & ":"
+                            destMacConstr = destMacConstr & Convert.ToString(serBuff(3 + index), 16).PadLeft(2, "0").ToUpper & ":"
+                            destMacConstr = destMacConstr & Convert.ToString(serBuff(4 + index), 16).PadLeft(2, "0").ToUpper & ":"
+                            destMacConstr = destMacConstr & Convert.ToString(serBuff(5 + index), 16).PadLeft(2, "0").ToUpper
                             ' Timestamp is milliseconds since periodS, zero-padded to 10 digits.
-                            displayText(Format(testx - periodS, "0000000000") & " DEST: " & scrMacConstr)
-                            scrMacConstr = ""
-                            dstMacConstr = dstMacConstr & Convert.ToString(serBuff(6 + index), 16).PadLeft(2, "0").ToUpper & ":"
-                            dstMacConstr = dstMacConstr & Convert.ToString(serBuff(7 + index), 16).PadLeft(2, "0").ToUpper & ":"
-                            dstMacConstr = dstMacConstr & Convert.ToString(serBuff(8 + index), 16).PadLeft(2, "0").ToUpper & ":"
-                            dstMacConstr = dstMacConstr & Convert.ToString(serBuff(9 + index), 16).PadLeft(2, "0").ToUpper & ":"
-                            dstMacConstr = dstMacConstr & Convert.ToString(serBuff(10 + index), 16).PadLeft(2, "0").ToUpper & ":"
-                            dstMacConstr = dstMacConstr & Convert.ToString(serBuff(11 + index), 16).PadLeft(2, "0").ToUpper
+                            displayText(Format(testx - periodS, "0000000000") & " DEST: " & destMacConstr)
+                            destMacConstr = ""
+                            srcMacConstr = srcMacConstr & Convert.ToString(serBuff(6 + index), 16).PadLeft(2, "0").ToUpper & ":"
+                            srcMacConstr = srcMacConstr & Convert.ToString(serBuff(7 + index), 16).PadLeft(2, "0").ToUpper & ":"
+                            srcMacConstr = srcMacConstr & Convert.ToString(serBuff(8 + index), 16).PadLeft(2, "0").ToUpper & ":"
+                            srcMacConstr = srcMacConstr & Convert.ToString(serBuff(9 + index), 16).PadLeft(2, "0").ToUpper & ":"
+                            srcMacConstr = srcMacConstr & Convert.ToString(serBuff(10 + index), 16).PadLeft(2, "0").ToUpper & ":"
+                            srcMacConstr = srcMacConstr & Convert.ToString(serBuff(11 + index), 16).PadLeft(2, "0").ToUpper
 
-                            displayText(" SRC: " & dstMacConstr)
-                            dstMacConstr = ""
+                            displayText(" SRC: " & srcMacConstr)
+                            srcMacConstr = ""
 
                             ' The type is compared as a hex string. For example, bytes 08 00 give
                             ' "0800"; ToLower makes "86DD" match "86dd".
@@ -237,7 +237,7 @@ Partial Public Class Form1
                                 bcrLen = bcrLen + dataLen                  ' new position for stream index 0
                             End If
                         End If
-                    ElseIf src(0) = 7 Then              ' report ID 07 means command/info result
+                    ElseIf src(0) = ATCMDOUT Then              ' report ID 07 means command/info result
                         ' note that if you have multiple channels, you'll probably have to check the index to be sure to buffer the info to the corresponding
                         ' interface/channel/etc.
                         If src(1) > 0 Then
@@ -569,7 +569,7 @@ Partial Public Class Form1
     Private Sub ToolStripTextBox10_KeyPress1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToolStripTextBox10.KeyPress
         Dim cmdstr As String
 
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Return) Then
             e.Handled = True
             If hostif = "UART" Then
                 If (SerialPort1.IsOpen) Then
@@ -596,7 +596,7 @@ Partial Public Class Form1
     Private Sub ToolStripTextBox11_KeyPress1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToolStripTextBox11.KeyPress
         Dim cmdstr As String
 
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Return) Then
             e.Handled = True
             If hostif = "UART" Then
                 If (SerialPort1.IsOpen) Then
@@ -625,7 +625,7 @@ Partial Public Class Form1
     Private Sub ToolStripTextBox12_KeyPress1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToolStripTextBox12.KeyPress
         Dim cmdstr As String
 
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Return) Then
             e.Handled = True
             If hostif = "UART" Then
                 If (SerialPort1.IsOpen) Then
@@ -668,9 +668,9 @@ Partial Public Class Form1
         iPerPeriod = 0
 
         Dim cnt_read As Integer = 0
-        Dim temp3 As String
+        Dim retProd As String
         Dim index As Integer
-        Dim counter2 As Double
+        Dim framesSent As Double
 
         ethBuff = ""
 
@@ -680,8 +680,8 @@ Partial Public Class Form1
             displayText("Checking product AT Command Set..." & vbCrLf)
             cnt_read = rcvDataBlocking("I?", response)
             displayText(Encoding.ASCII.GetString(response) & vbCrLf)
-            temp3 = strToken(Encoding.ASCII.GetString(response), ",", 2)
-            If (temp3.Contains(".SE")) Then
+            retProd = strToken(Encoding.ASCII.GetString(response), ",", 2)
+            If (retProd.Contains(".SE")) Then
                 displayText("Custom AT Command Set found" & vbCrLf)
                 atcmdset = 2
             Else
@@ -723,16 +723,16 @@ Partial Public Class Form1
         End Try
 
         ' The parsed length is written back to the box, so the text matches the value used.
-        Dim pingLen1 As Integer = CInt(ToolStripTextBox13.Text)
-        ethPacket = createEtherFrame(destAddr, destMAC, srcAddr, srcMAC, pingLen1)
-        ToolStripTextBox13.Text = CStr(pingLen1)
+        Dim pingLen As Integer = CInt(ToolStripTextBox13.Text)
+        ethPacket = createEtherFrame(destAddr, destMAC, srcAddr, srcMAC, pingLen)
+        ToolStripTextBox13.Text = CStr(pingLen)
         response = ethPacket
 
         If raw = False Then
             displayText("  Sending frame(s)" & vbCrLf)
             ethBuff = ""
             For index = 0 To (ethPacket.Length - 1)
-                ethBuff = ethBuff & Convert.ToString(ethPacket(index), 16).PadLeft(2, "0").ToUpper & ""
+                ethBuff = ethBuff & Convert.ToString(ethPacket(index), 16).PadLeft(2, "0").ToUpper
             Next
             displayText(ethBuff & vbCrLf & "> ")
         Else
@@ -764,8 +764,9 @@ Partial Public Class Form1
                 sendDataBytesBlocking(buff, ethPacket, cmdTimeout)
             End If
             ' In raw mode frames only go into sndQ. The loop busy-waits with DoEvents until the
-            ' interval has passed since this pass began, and skips the wait after the last frame.
-            ' Outside raw mode each send blocks, then the thread sleeps for the interval.
+            ' interval has passed since this pass began; after the last frame it sleeps for the
+            ' interval instead. Outside raw mode each send blocks, then the thread sleeps for the
+            ' interval.
             If ((raw = True) And counter <> 0) Then
                 'experimental buffer top off
                 While ((GetTickCount() - ihere - iPerPeriod) < CDbl(ToolStripTextBox15.Text))
@@ -783,16 +784,16 @@ Partial Public Class Form1
         ' Frames sent: for count 0 this is Int32.MaxValue minus the repeats left, otherwise the
         ' configured count.
         If ToolStripTextBox14.Text = "0" Then
-            counter2 = 2147483647 - counter
+            framesSent = 2147483647 - counter
         Else
             counter = CDbl(ToolStripTextBox14.Text)
-            counter2 = counter
+            framesSent = counter
         End If
 
         ' Counts ping data bytes only, not the 42 header bytes. For example, 100 frames x 32 =
         ' 3200 bytes over iPerPeriod = 1000 ms gives 25600 bps. iPerPeriod is taken at the start
         ' of the last pass, so the last send and wait are not timed.
-        counter = counter2 * CDbl(ToolStripTextBox13.Text)
+        counter = framesSent * CDbl(ToolStripTextBox13.Text)
         If raw = False Then
             cnt = 0
             displayText("completed " & counter & "bytes in " & ((iPerPeriod - cnt)) & "ms " & Format((counter * 8000) / (iPerPeriod - cnt), "#.#") & "bps" & vbCrLf)

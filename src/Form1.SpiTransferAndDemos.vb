@@ -23,8 +23,8 @@ Partial Public Class Form1
         'Resize rxBuff to be the same size as the returned buffer (or larger)
         Dim result, bytes_written As Long
         Dim i As Long
-        Dim bitRate As Integer
-        bitRate = 0
+        Dim delayCycles As Integer
+        delayCycles = 0
         Dim delay As Integer
         delay = 0
         Try
@@ -40,14 +40,14 @@ Partial Public Class Form1
             bytes_written = 0
             For i = 0 To length - 1
                 ch_spi_queue_byte(Handle, 1, txBuff(i))
-                bytes_written = ch_spi_queue_delay_cycles(Handle, bitRate)
+                bytes_written = ch_spi_queue_delay_cycles(Handle, delayCycles)
             Next i
             'Add NOPs if rlength > length
             If rlength > length Then
                 bytes_written = ch_spi_queue_delay_ns(Handle, delay)
                 For i = 0 To rlength - length - 1
                     ch_spi_queue_byte(Handle, 1, nlarray(i))
-                    bytes_written = ch_spi_queue_delay_cycles(Handle, bitRate)
+                    bytes_written = ch_spi_queue_delay_cycles(Handle, delayCycles)
                 Next i
             End If
 
@@ -309,7 +309,7 @@ Partial Public Class Form1
         Dim thrput As Double
         Dim waitP As Integer
         Dim i As Integer
-        Dim newArray(1452) As Byte
+        Dim packet(1452) As Byte
         Dim txStmp_t As Double
         Dim txAck_t As Double
         Dim readCNT As Integer
@@ -336,15 +336,15 @@ Partial Public Class Form1
         lenSet = cmd.Length + cssz
         ' For cssz = 1460, cmd is 8 characters and the packet is 1468 bytes. cssz must be at least
         ' 6, because the SPI path stamps a 6-digit count over the first payload bytes.
-        Array.Resize(newArray, lenSet)
+        Array.Resize(packet, lenSet)
 
-        Array.Copy(System.Text.Encoding.GetEncoding(437).GetBytes(cmd), 0, newArray, 0, cmd.Length)
+        Array.Copy(System.Text.Encoding.GetEncoding(437).GetBytes(cmd), 0, packet, 0, cmd.Length)
         For i = 0 To cssz - 1
-            newArray(i + cmd.Length) = ((i Mod 256))
+            packet(i + cmd.Length) = ((i Mod 256))
         Next i
         ' Code page 437 gives one character per byte, so the UART path sends the same byte
         ' pattern; it carries no packet count.
-        cmdStr = New String(Encoding.GetEncoding(437).GetChars(newArray))
+        cmdStr = New String(Encoding.GetEncoding(437).GetChars(packet))
 
         ReDim sts(0 To 2)
         sts(0) = &H52
@@ -382,12 +382,12 @@ Partial Public Class Form1
                 Select Case readCNT
                     Case 0
 
-                        Array.Copy(System.Text.Encoding.GetEncoding(437).GetBytes(Format(sendCnt, "000000")), 0, newArray, cmd.Length, 6)
-                        writeReadSPI(newArray, lenSet, 0, 1)
+                        Array.Copy(System.Text.Encoding.GetEncoding(437).GetBytes(Format(sendCnt, "000000")), 0, packet, cmd.Length, 6)
+                        writeReadSPI(packet, lenSet, 0, 1)
                         ' spiTX is filled before spiTXlen is set, because getSdrdyStatus sends
                         ' spiTX as soon as spiTXlen is nonzero.
                         Array.Resize(spiTX, lenSet)
-                        Array.Copy(newArray, spiTX, lenSet)
+                        Array.Copy(packet, spiTX, lenSet)
                         spiTXlen = lenSet
 
                     Case 1
@@ -415,7 +415,7 @@ Partial Public Class Form1
                     End If
                     Exit While
                 End If
-                If waitP <> "0" Then
+                If waitP <> 0 Then
                     usec(waitP)
                 End If
 
@@ -441,7 +441,7 @@ Partial Public Class Form1
                     wait_t = GetTickCount
                 End If
                 sendCMDBlocking(cmdStr, cmdTimeout)
-                If waitP <> "0" Then
+                If waitP <> 0 Then
                     usec(waitP)
                 End If
 

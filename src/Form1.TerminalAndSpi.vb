@@ -7,14 +7,6 @@ Imports TotalPhase
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ' Global variable for timeout waiting for synchronous completion
-    ' Global variable for carrier detect
-    ' Global variable to enable/disable echo of input commands from HID
-    ' Global variable for HID or UART interface
-
-    ' Global variables for spi.  TotalPhase doesn't seem to like TotalPhase.array bound passed
-
-    ' Global array for splitting fields on returned data
 
     Private Sub QuitAPToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles QuitAPToolStripMenuItem.Click
         ' Send ID to quit direct access AP mode
@@ -48,8 +40,8 @@ Partial Public Class Form1
 
     Private Sub SetupToolStripMenuItem1_Click(sender As System.Object, e As System.EventArgs) Handles SetupToolStripMenuItem1.Click
         Dim retval As Integer
-        ' sendbuf(100) holds 101 bytes for the A? reply.
-        Dim sendbuf(100) As Byte
+        ' rcvbuf(100) holds 101 bytes for the A? reply.
+        Dim rcvbuf(100) As Byte
         Dim sendstr As String = ""
 
         If hostif = "UART" Then
@@ -69,18 +61,18 @@ Partial Public Class Form1
         sendCMDBlocking("---", cmdTimeout)
         ' The A? reply is a comma list; tokens 1 to 8 land in field(0) to field(7), so field must
         ' have at least nine slots.
-        retval = rcvDataBlocking("A?", sendbuf)
+        retval = rcvDataBlocking("A?", rcvbuf)
         For i = 0 To 7
-            field(i) = strToken(System.Text.Encoding.ASCII.GetString(sendbuf), ",", i + 1)
+            field(i) = strToken(System.Text.Encoding.ASCII.GetString(rcvbuf), ",", i + 1)
         Next
         field(8) = "0" 'Default to No web page capability when displaying the dialog box
 
         ' Show form
         retval = Form13.ShowDialog(Me)
 
-        ' On a dialog result of 1 (OK), the values now in field() are written back, with AS first
+        ' On a dialog result of OK, the values now in field() are written back, with AS first
         ' carrying field(8) and field(0).
-        If retval = 1 Then
+        If retval = DialogResult.OK Then
             sendstr = "AS=" & field(8) & "," & field(0)
             ' Any carriage return in the assembled AS command is removed before sending.
             sendCMDBlocking(sendstr.Replace(vbCr, ""), cmdTimeout)  ' security, Z6=, AC=, A1=, A2=, AL=
@@ -167,29 +159,25 @@ Partial Public Class Form1
     ' the current line
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
 
-        Dim tmp As String = ""
         Dim ind As Integer
         Dim sendbuf, nlbuf, cntlE, linefeedbuf As Byte()
-        Dim str1, retString As String
+        Dim cmdstr, retString As String
         Dim metextindex As Integer = 0
         Dim sendCount As Integer
 
         Dim hidbuf() As Byte
 
         ' Send ID to quit direct access AP mode
-        Dim nlbuf0() As Byte = {&H11, &H0}
         ' Over UART only the first byte (&H11, Control-Q) is written; SPI sends both bytes so the
         ' pair swap has a full pair.
-        nlbuf = nlbuf0
+        nlbuf = New Byte() {&H11, &H0}
 
         ' Send ID to end direct access AP line
-        Dim cntlE0() As Byte = {&H5, &H0}
-        cntlE = cntlE0
+        cntlE = New Byte() {&H5, &H0}
 
-        Dim ltrf0() As Byte = {10, 10}
-        linefeedbuf = ltrf0
+        linefeedbuf = New Byte() {10, 10}
         ind = 0
-        str1 = ""
+        cmdstr = ""
         sendbuf = Nothing
 
         ' HID reports are 64 bytes: byte 0 carries ATCMDIN, byte 1 the control code, and the rest
@@ -262,7 +250,7 @@ Partial Public Class Form1
                 sendCount = 2
                 writeReadSPI(nlbuf, sendCount, 0, 1)
             ElseIf hostif = "HID" Then
-                Array.Clear(hidbuf, 0, 64)
+                Array.Clear(hidbuf, 0, ATCMDINSZ)
                 hidbuf(0) = ATCMDIN
                 hidbuf(1) = &H11
                 writeData(hidbuf, 0, hidbuf.Length)
@@ -280,7 +268,7 @@ Partial Public Class Form1
                 sendCount = 2
                 writeReadSPI(cntlE, sendCount, 0, 1)
             ElseIf hostif = "HID" Then
-                Array.Clear(hidbuf, 0, 64)
+                Array.Clear(hidbuf, 0, ATCMDINSZ)
                 hidbuf(0) = ATCMDIN
                 hidbuf(1) = &H5
                 writeData(hidbuf, 0, hidbuf.Length)
@@ -300,25 +288,24 @@ Partial Public Class Form1
             End If
 
 
-            tmp = TextBox1.Text.Substring(metextindex)
-            str1 = tmp.Replace(vbCr, "").Replace(vbLf, "")
+            cmdstr = TextBox1.Text.Substring(metextindex).Replace(vbCr, "").Replace(vbLf, "")
             ' Typed escape text becomes control characters: \r becomes CR and \n becomes LF, while
             ' \0 becomes the character "1".
-            str1 = str1.Replace("\r", vbCr).Replace("\n", vbLf).Replace("\0", CStr(1))
+            cmdstr = cmdstr.Replace("\r", vbCr).Replace("\n", vbLf).Replace("\0", CStr(1))
             If hostif <> "HID" Then
-                sendCMD(str1)
+                sendCMD(cmdstr)
 
             Else
                 ' Over HID, commands starting with A0 are refused with the warning built above; a
                 ' one-character command skips this test.
-                If str1.Length > 1 Then
-                    If str1.Substring(0, 2) = "A0" Then
-                        MsgBox(retString & "(" & str1 & ")", MsgBoxStyle.Information)
+                If cmdstr.Length > 1 Then
+                    If cmdstr.Substring(0, 2) = "A0" Then
+                        MsgBox(retString & "(" & cmdstr & ")", MsgBoxStyle.Information)
                         Exit Sub
                     End If
                 End If
                 ' HID commands wait up to 120000 ms rather than cmdTimeout.
-                sendCMDBlocking(str1, 120000)
+                sendCMDBlocking(cmdstr, 120000)
             End If
         End If
         debugEcho = True
@@ -407,7 +394,7 @@ Partial Public Class Form1
         Dim aaSPICSPol As Integer = 0
         Dim spiOrder As String = ""
         Dim chSPIByteOrder As Integer = 0
-        Dim chDRDYpin As String
+        Dim chSpiMode As String
 
         ' Array.Resize keeps existing contents; nlarray is then refilled with spiReadChar as the
         ' bytes clocked out on every read.
@@ -440,19 +427,19 @@ Partial Public Class Form1
             CheetahApi.ch_target_power(ch_spiPort, 0)
 
             ' Configure the device parameters 
-            chDRDYpin = ToolStripTextBox21.Text
+            chSpiMode = ToolStripTextBox21.Text
             ' Text "0" to "3" selects the SPI mode, with polarity as the high bit and phase as the
             ' low bit, so "2" gives Pol 1, Phase 0. Any other text keeps 0 and 0.
-            If chDRDYpin = "0" Then
+            If chSpiMode = "0" Then
                 spiPol = 0
                 spiPhase = 0
-            ElseIf chDRDYpin = "1" Then
+            ElseIf chSpiMode = "1" Then
                 spiPol = 0
                 spiPhase = 1
-            ElseIf chDRDYpin = "2" Then
+            ElseIf chSpiMode = "2" Then
                 spiPol = 1
                 spiPhase = 0
-            ElseIf chDRDYpin = "3" Then
+            ElseIf chSpiMode = "3" Then
                 spiPol = 1
                 spiPhase = 1
             End If
@@ -488,17 +475,17 @@ Partial Public Class Form1
             displayText("    Power = " & aardPower & vbCrLf)
 
             ' Configure the device parameters 
-            Dim aaDRDYpin As String = ToolStripTextBox21.Text
-            If aaDRDYpin = "0" Then
+            Dim aaSpiMode As String = ToolStripTextBox21.Text
+            If aaSpiMode = "0" Then
                 spiPol = 0
                 spiPhase = 0
-            ElseIf aaDRDYpin = "1" Then
+            ElseIf aaSpiMode = "1" Then
                 spiPol = 0
                 spiPhase = 1
-            ElseIf aaDRDYpin = "2" Then
+            ElseIf aaSpiMode = "2" Then
                 spiPol = 1
                 spiPhase = 0
-            ElseIf aaDRDYpin = "3" Then
+            ElseIf aaSpiMode = "3" Then
                 spiPol = 1
                 spiPhase = 1
             End If
@@ -574,19 +561,19 @@ Partial Public Class Form1
         Dim inBuf() As Byte = Nothing
         Dim csStatus As Integer = 0
 
-        Dim length2 As Integer
+        Dim paddedLen As Integer
         Dim i As Integer
         Dim temp As Byte
         Dim writeBuffer() As Byte = Nothing
 
         ' Rounds the write length up to an even count so the pair swap below always has a partner
         ' byte; 3 bytes become 4, and 2 stay 2.
-        length2 = wSize + (wSize Mod 2)
-        sizeIn = length2
+        paddedLen = wSize + (wSize Mod 2)
+        sizeIn = paddedLen
 
         ' Create the in, write out buffers
-        Array.Resize(writeBuffer, length2 + 0)
-        Array.Resize(inBuf, length2 + 0)
+        Array.Resize(writeBuffer, paddedLen)
+        Array.Resize(inBuf, paddedLen)
 
         ' Setup the out buffer
 
@@ -600,7 +587,7 @@ Partial Public Class Form1
         End If
 
         ' Array manip
-        For i = 0 To length2 - 1 Step 2
+        For i = 0 To paddedLen - 1 Step 2
             ' Flip bytes.  Some devices are little endian.  Older STMicro devices.
             temp = writeBuffer(i)
             writeBuffer(i) = writeBuffer(i + 1)
@@ -610,7 +597,7 @@ Partial Public Class Form1
         tmp = System.Text.Encoding.GetEncoding(437).GetChars(writeBuffer)
 
         ' Send the command
-        writeCheetah(ch_spiPort, length2, writeBuffer, sizeIn, inBuf)
+        writeCheetah(ch_spiPort, paddedLen, writeBuffer, sizeIn, inBuf)
 
         ' Setup the in buffer
         For i = 0 To sizeIn - 1 Step 2
@@ -742,24 +729,24 @@ Partial Public Class Form1
             displayText("Found " & num & " device(s)" & vbCrLf)
             Dim i As Long
             Dim inUseStr As String
-            Dim tmpbyte As Integer = 0
+            Dim port As Integer = 0
 
             For i = 0 To (num - 1)
-                tmpbyte = ports(i)
+                port = ports(i)
                 ' Determine if the device is in-use
                 inUseStr = "   (avail)"
                 ' As with the Cheetah, the last free port becomes aa_spiPort; an in-use port has
                 ' its &H8000 bit masked off for display.
-                If (tmpbyte And &H8000) <> 0 Then
+                If (port And &H8000) <> 0 Then
                     inUseStr = "   (in-use)"
-                    tmpbyte = tmpbyte And &H7FFF
+                    port = port And &H7FFF
                 Else
-                    aa_spiPort = tmpbyte
+                    aa_spiPort = port
                 End If
 
                 ' The "####-######" format gives the same split, so 1234567890 shows as
                 ' 1234-567890.
-                displayText("    port = " & tmpbyte & inUseStr & " (" & Format(uids(i), "####-######") & ")" & vbCrLf)
+                displayText("    port = " & port & inUseStr & " (" & Format(uids(i), "####-######") & ")" & vbCrLf)
             Next i
         Else
             displayText("No Aardvark devices found." & vbCrLf)
