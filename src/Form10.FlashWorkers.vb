@@ -211,10 +211,10 @@ Partial Public Class Form10
         ' RunWorkerCompleted as e.Error.
         flash_results(0) = 0
         args = e.Argument
-        main.displayText("args(0) = " & args(0).ToString)
-        main.displayText("args(1) = " & args(1).ToString)
-        main.displayText("args(2) = " & args(2).ToString)
-        tmpstr = args(2).ToString()
+        main.displayText("args(0) = " & args(0))
+        main.displayText("args(1) = " & args(1))
+        main.displayText("args(2) = " & args(2))
+        tmpstr = args(2)
         Form1.flashSTM32(args(0), args(1), tmpstr)
         main.displayText(tmpstr)
         ' Success is read from the tool's output text: "wrote" for every core except bcm4390x,
@@ -252,10 +252,10 @@ Partial Public Class Form10
         Dim tmpstr As String = Nothing
         flash_results(1) = 0
         args = e.Argument
-        main.displayText("args(0) = " & args(0).ToString)
-        main.displayText("args(1) = " & args(1).ToString)
-        main.displayText("args(2) = " & args(2).ToString)
-        tmpstr = args(2).ToString()
+        main.displayText("args(0) = " & args(0))
+        main.displayText("args(1) = " & args(1))
+        main.displayText("args(2) = " & args(2))
+        tmpstr = args(2)
         Form1.flashSTM32(args(0), args(1), tmpstr)
 
         If pCore <> "bcm4390x" Then
@@ -288,10 +288,10 @@ Partial Public Class Form10
         Dim tmpstr As String = Nothing
         flash_results(2) = 0
         args = e.Argument
-        main.displayText("args(0) = " & args(0).ToString)
-        main.displayText("args(1) = " & args(1).ToString)
-        main.displayText("args(2) = " & args(2).ToString)
-        tmpstr = args(2).ToString()
+        main.displayText("args(0) = " & args(0))
+        main.displayText("args(1) = " & args(1))
+        main.displayText("args(2) = " & args(2))
+        tmpstr = args(2)
         Form1.flashSTM32(args(0), args(1), tmpstr)
 
         If pCore <> "bcm4390x" Then
@@ -325,10 +325,10 @@ Partial Public Class Form10
         Dim tmpstr As String = Nothing
         flash_results(3) = 0
         args = e.Argument
-        main.displayText("args(0) = " & args(0).ToString)
-        main.displayText("args(1) = " & args(1).ToString)
-        main.displayText("args(2) = " & args(2).ToString)
-        tmpstr = args(2).ToString()
+        main.displayText("args(0) = " & args(0))
+        main.displayText("args(1) = " & args(1))
+        main.displayText("args(2) = " & args(2))
+        tmpstr = args(2)
         Form1.flashSTM32(args(0), args(1), tmpstr)
 
         If pCore <> "bcm4390x" Then
@@ -373,13 +373,11 @@ Partial Public Class Form10
     ''' Decrements, then reads. On an empty stack the index stays 0 and stck(0) is returned again.
     ''' </summary>
     Public Function pop() As Object
-        Dim val5
         stck_index = stck_index - 1
         If stck_index < 0 Then
             stck_index = 0
         End If
-        val5 = stck(stck_index)
-        Return val5
+        Return stck(stck_index)
     End Function
     ''' <summary>
     ''' macMode 0 means fmfg 1 with Button15 hidden. macMode 1 means fmfg 0, Button15 shown, and
@@ -454,7 +452,7 @@ Partial Public Class Form10
     Sub powerControl(ByRef voltage As String, ByRef current As String, ByRef state As Integer, ByRef rvalue As Integer)
         Dim cmd As String = ""
         Dim port As String = ""
-        Dim tmp2 As Integer
+        Dim pollsLeft As Integer
         Dim l As String()
         Dim rcv As String
         Dim status As Integer
@@ -479,7 +477,7 @@ Partial Public Class Form10
                     ' "COM5".
                     port = port.Substring(0, port.IndexOf(":"))
                 End If
-                Form1.openSP(port, 9600, False, 8, 1)
+                Form1.openSP(port, 9600, 0, 8, 1)
             Else
                 ' Returns with rvalue 0 and skips closeSerialPort, since no port was opened.
                 Exit Sub
@@ -498,8 +496,8 @@ Partial Public Class Form10
                     status = Form1.rcvUartBlocking(cmd, vbLf, retStr, timeout)
                     status_s = retStr
 
-                    ' tmp2 is 0 here, so this line always logs CMD(10).
-                    Form1.displayText("CMD(" & CStr(10 - tmp2) & "): " & cmd & " Response: (" & CStr(status) & ") " & status_s & vbCrLf)
+                    ' pollsLeft is 0 here, so this line always logs CMD(10).
+                    Form1.displayText("CMD(" & CStr(10 - pollsLeft) & "): " & cmd & " Response: (" & CStr(status) & ") " & status_s & vbCrLf)
 
                 ElseIf state = 3 Then
                     Form1.displayText(vbCrLf & "[POWER  ] Current Off" & prompt)
@@ -526,9 +524,9 @@ Partial Public Class Form10
 
 
                     status_s = "00"
-                    tmp2 = 10
+                    pollsLeft = 10
                     ' Polls STATUS? until the reply contains "01", "10" or "11", for at most 10
-                    ' queries. tmp2 counts 10 down to 0, so the log shows CMD(0) to CMD(9). The
+                    ' queries. pollsLeft counts 10 down to 0, so the log shows CMD(0) to CMD(9). The
                     ' tenth query exits before the voltage and current reads, so the worst case is
                     ' 10 status and 18 readback calls.
                     Do While status_s.Contains("01") = False And status_s.Contains("10") = False And status_s.Contains("11") = False
@@ -536,9 +534,9 @@ Partial Public Class Form10
                         cmd = "STATUS?" & vbCrLf
                         status = Form1.rcvUartBlocking(cmd, vbLf, retStr, timeout)
                         status_s = retStr
-                        Form1.displayText("CMD(" & CStr(10 - tmp2) & "): " & cmd & " Response: (" & CStr(status) & ") " & status_s & vbCrLf)
-                        tmp2 = tmp2 - 1
-                        If tmp2 = 0 Then
+                        Form1.displayText("CMD(" & CStr(10 - pollsLeft) & "): " & cmd & " Response: (" & CStr(status) & ") " & status_s & vbCrLf)
+                        pollsLeft = pollsLeft - 1
+                        If pollsLeft = 0 Then
                             Exit Do
                         End If
 
@@ -578,19 +576,17 @@ Partial Public Class Form10
     ''' empty. Code page 437 maps each byte to one character, so any byte value decodes.
     ''' </summary>
     Public Function readSerialPort() As String
-        Dim rvalue As String
-        Dim cmd As String = ""
+        Dim chunk As String = ""
         Dim rcvstr As String = ""
 
         System.Threading.Monitor.Enter(Form1.rcvQLock)
         While Form1.rcvQ.Count > 0
-            cmd = System.Text.Encoding.GetEncoding(437).GetString(Form1.rcvQ.Dequeue())
-            rcvstr = rcvstr & cmd
+            chunk = System.Text.Encoding.GetEncoding(437).GetString(Form1.rcvQ.Dequeue())
+            rcvstr = rcvstr & chunk
         End While
         System.Threading.Monitor.Exit(Form1.rcvQLock)
 
-        rvalue = rcvstr
-        Return rvalue
+        Return rcvstr
     End Function
     Private Sub ComboBox10_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox10.SelectedIndexChanged
         ' Every selection change while pwrMode is 1 flips the supply: the first change turns it on

@@ -4,7 +4,7 @@ Partial Public Class Form10
         Inherits System.Windows.Forms.Form
 
         Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
-            Dim strScript, strUnit As String
+            Dim strScript, wlMode As String
             Dim foldername As String 'jtag reset script/file name
             Dim my_args_in() As String
             Dim i As Integer
@@ -35,15 +35,15 @@ Partial Public Class Form10
                 'appends debug to the end of the WL command
                 'this will print everything thet the WL.exe program executes during this test
 
-                strUnit = "debug"
+                wlMode = "debug"
             Else
-                strUnit = "none"
+                wlMode = "none"
             End If
 
             ' Checked after the debug box, so "remac" wins over "debug" when both are ticked. Only
             ' one mode string reaches runWL.
             If CheckBox7.Checked = True Then
-                strUnit = "remac"
+                wlMode = "remac"
             End If
 
             ' Stamps the main form with the build version and start time. Form1.TextBox1 is
@@ -66,7 +66,7 @@ Partial Public Class Form10
             mStartTime = GetTickCount()
 
             ' Yellow marks a run in progress and green marks ready. Every exit path shown sets it
-            ' back to green except a failed power-down.
+            ' back to green.
             Button9.BackColor = Color.Yellow
 
             ' Release any port left open by an earlier run before the per-unit openSP calls.
@@ -114,8 +114,8 @@ Partial Public Class Form10
 
             'start out at 3.3 V
             If pwrMode = 1 Then
-                ' The arguments are voltage "03.30", current limit "0.700" and a colour code (1 =
-                ' green). The same limits are passed again at power-down with colour 0.
+                ' The arguments are voltage "03.30", current limit "0.700" and state 1 (output
+                ' on). The same limits are passed again at power-down with state 0.
                 Call powerControl("03.30", "0.700", 1, pwrret) 'voltage, current, color 0 = red, 1=green
             End If
             bw1_finshed = 0 'jtag
@@ -269,11 +269,11 @@ Partial Public Class Form10
                             ' runWL only ever clears mac_results. After a successful run the value
                             ' stays as it was: 1 if the MFG pass succeeded, or -1 if MFG did not
                             ' run. A -1 leaves the MAC LED yellow and does not fail the unit.
-                            If Form1.runWL(ComboBox1.SelectedItem, expectedMAC(0), strUnit, 1, pType) = 0 Then
+                            If Form1.runWL(ComboBox1.SelectedItem, expectedMAC(0), wlMode, 1, pType) = 0 Then
                                 mac_results(0) = 0
                             End If
                         Else 'WFC
-                            If Form1.runWL(ComboBox14.SelectedItem, expectedMAC(0), strUnit, 1, pType) = 0 Then
+                            If Form1.runWL(ComboBox14.SelectedItem, expectedMAC(0), wlMode, 1, pType) = 0 Then
                                 mac_results(0) = 0
                             End If
                         End If
@@ -291,11 +291,11 @@ Partial Public Class Form10
                     TextBox3.Refresh()
                     If expectedMAC(1) <> "00:00:00:00:00:00" Then
                         If sType <> "43903" Then 'non-WFC
-                            If Form1.runWL(ComboBox2.SelectedItem, expectedMAC(1), strUnit, 2, pType) = 0 Then
+                            If Form1.runWL(ComboBox2.SelectedItem, expectedMAC(1), wlMode, 2, pType) = 0 Then
                                 mac_results(1) = 0
                             End If
                         Else 'WFC
-                            If Form1.runWL(ComboBox13.SelectedItem, expectedMAC(1), strUnit, 2, pType) = 0 Then
+                            If Form1.runWL(ComboBox13.SelectedItem, expectedMAC(1), wlMode, 2, pType) = 0 Then
                                 mac_results(1) = 0
                             End If
                         End If
@@ -314,11 +314,11 @@ Partial Public Class Form10
                     TextBox3.Refresh()
                     If expectedMAC(2) <> "00:00:00:00:00:00" Then
                         If sType <> "43903" Then 'non-WFC
-                            If Form1.runWL(ComboBox3.SelectedItem, expectedMAC(2), strUnit, 3, pType) = 0 Then
+                            If Form1.runWL(ComboBox3.SelectedItem, expectedMAC(2), wlMode, 3, pType) = 0 Then
                                 mac_results(2) = 0
                             End If
                         Else 'WFC
-                            If Form1.runWL(ComboBox12.SelectedItem, expectedMAC(2), strUnit, 3, pType) = 0 Then
+                            If Form1.runWL(ComboBox12.SelectedItem, expectedMAC(2), wlMode, 3, pType) = 0 Then
                                 mac_results(2) = 0
                             End If
                         End If
@@ -336,11 +336,11 @@ Partial Public Class Form10
                     TextBox3.Refresh()
                     If expectedMAC(3) <> "00:00:00:00:00:00" Then
                         If sType <> "43903" Then 'non-WFC
-                            If Form1.runWL(ComboBox4.SelectedItem, expectedMAC(3), strUnit, 4, pType) = 0 Then
+                            If Form1.runWL(ComboBox4.SelectedItem, expectedMAC(3), wlMode, 4, pType) = 0 Then
                                 mac_results(3) = 0
                             End If
                         Else 'WFC
-                            If Form1.runWL(ComboBox11.SelectedItem, expectedMAC(3), strUnit, 4, pType) = 0 Then
+                            If Form1.runWL(ComboBox11.SelectedItem, expectedMAC(3), wlMode, 4, pType) = 0 Then
                                 mac_results(3) = 0
                             End If
                         End If
@@ -350,7 +350,7 @@ Partial Public Class Form10
                     End If
 
                 End If
-                printText("[PRGMMAC] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & vbCrLf & "> ")
+                printText("[PRGMMAC] Time: " & ((GetTickCount() - startTime) / 1000) & "sec" & prompt)
             End If
 
             ' The workers write their outcome into flash_results, so the MFG pass left values
@@ -483,7 +483,7 @@ Partial Public Class Form10
                     ' opened.
                     Form1.resetSTM32(pCore, ComboBox5.SelectedItem)
 
-                    Form1.rcvBlocking("2011-20", CType(1, Byte), reset_timeout, retstr)
+                    Form1.rcvBlocking("2011-20", 1, reset_timeout, retstr)
 
                     ' In Visual Basic, comparing a string to Nothing with = is also True for an
                     ' empty string. So both "no reply" and "empty reply" from rcvBlocking count as
@@ -525,7 +525,7 @@ Partial Public Class Form10
                     Form1.displayText("[FLASH  ] Reseting unit via JTAG" & prompt)
                     Form1.resetSTM32(pCore, ComboBox6.SelectedItem)
 
-                    Form1.rcvBlocking("2011-20", CType(1, Byte), reset_timeout, retstr)
+                    Form1.rcvBlocking("2011-20", 1, reset_timeout, retstr)
 
                     If retstr = Nothing Then
                         retval = 0
@@ -557,7 +557,7 @@ Partial Public Class Form10
                     Form1.displayText("[FLASH  ] Reseting unit via JTAG" & prompt)
                     Form1.resetSTM32(pCore, ComboBox7.SelectedItem)
 
-                    Form1.rcvBlocking("2011-20", CType(1, Byte), reset_timeout, retstr)
+                    Form1.rcvBlocking("2011-20", 1, reset_timeout, retstr)
 
                     If retstr = Nothing Then
                         retval = 0
@@ -589,7 +589,7 @@ Partial Public Class Form10
                     ' the reset.
                     Form1.resetSTM32(pCore, ComboBox8.SelectedItem)
 
-                    Form1.rcvBlocking("2011-20", CType(1, Byte), reset_timeout, retstr)
+                    Form1.rcvBlocking("2011-20", 1, reset_timeout, retstr)
 
                     If retstr = Nothing Then
                         retval = 0
@@ -629,7 +629,7 @@ Partial Public Class Form10
                     Form1.displayText("[TEST   ] Reseting unit via JTAG" & prompt)
                     Form1.resetSTM32(pCore, ComboBox5.SelectedItem)
 
-                    Form1.rcvBlocking("2011-20", CType(1, Byte), reset_timeout, retstr)
+                    Form1.rcvBlocking("2011-20", 1, reset_timeout, retstr)
 
                     If retstr = Nothing Then
                         retval = 0
@@ -666,7 +666,7 @@ Partial Public Class Form10
                     Form1.displayText("[TEST   ] Reseting unit via JTAG" & prompt)
                     Form1.resetSTM32(pCore, ComboBox6.SelectedItem)
 
-                    Form1.rcvBlocking("2011-20", CType(1, Byte), reset_timeout, retstr)
+                    Form1.rcvBlocking("2011-20", 1, reset_timeout, retstr)
 
                     If retstr = Nothing Then
                         retval = 0
@@ -697,7 +697,7 @@ Partial Public Class Form10
                     Form1.displayText("[TEST   ] Reseting unit via JTAG" & prompt)
                     Form1.resetSTM32(pCore, ComboBox7.SelectedItem)
 
-                    Form1.rcvBlocking("2011-20", CType(1, Byte), reset_timeout, retstr)
+                    Form1.rcvBlocking("2011-20", 1, reset_timeout, retstr)
 
                     If retstr = Nothing Then
                         retval = 0
@@ -727,7 +727,7 @@ Partial Public Class Form10
                     Form1.displayText("[TEST   ] Reseting unit via JTAG" & prompt)
                     Form1.resetSTM32(pCore, ComboBox8.SelectedItem)
 
-                    Form1.rcvBlocking("2011-20", CType(1, Byte), reset_timeout, retstr)
+                    Form1.rcvBlocking("2011-20", 1, reset_timeout, retstr)
 
                     If retstr = Nothing Then
                         retval = 0
@@ -947,8 +947,8 @@ Partial Public Class Form10
             End If
 
             If pwrMode = 1 Then
-                ' Power-down happens only on the normal path after the summary, with colour 0 =
-                ' red. The pwrret check is the last statement, so exiting here changes nothing.
+                ' Power-down happens only on the normal path after the summary, with state 0 (output
+                ' off). The pwrret check is the last statement, so exiting here changes nothing.
                 Call powerControl("03.30", "0.700", 0, pwrret) 'power down the unit
                 If pwrret = -1 Then
                     Exit Sub

@@ -17,7 +17,7 @@ Partial Public Class Form10
 
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
         Dim names As String()
-        Dim iCount As Integer
+        Dim lastIndex As Integer
         ' Saved before clearing, because clearing drops the selection and its SelectedIndexChanged
         ' handler writes that into My.Settings.
         Dim temp(3) As String
@@ -36,8 +36,8 @@ Partial Public Class Form10
         ComboBox4.Items.Add("    ")
         names = IO.Ports.SerialPort.GetPortNames()
         ' With no ports, GetUpperBound gives -1 and the loop adds nothing.
-        iCount = names.GetUpperBound(0)
-        For n As Integer = 0 To iCount Step 1
+        lastIndex = names.GetUpperBound(0)
+        For n As Integer = 0 To lastIndex Step 1
             ComboBox1.Items.Add(names(n))
             ComboBox2.Items.Add(names(n))
             ComboBox3.Items.Add(names(n))
@@ -102,7 +102,7 @@ Partial Public Class Form10
 
     Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button16.Click
         Dim names As String()
-        Dim iCount As Integer
+        Dim lastIndex As Integer
         Dim temp(3) As String
         ' Reselects from the stored settings rather than from the current selections.
         temp(0) = My.Settings.WLPORT0
@@ -118,8 +118,8 @@ Partial Public Class Form10
         ComboBox12.Items.Add("    ")
         ComboBox11.Items.Add("    ")
         names = IO.Ports.SerialPort.GetPortNames()
-        iCount = names.GetUpperBound(0)
-        For n As Integer = 0 To iCount Step 1
+        lastIndex = names.GetUpperBound(0)
+        For n As Integer = 0 To lastIndex Step 1
             ComboBox14.Items.Add(names(n))
             ComboBox13.Items.Add(names(n))
             ComboBox12.Items.Add(names(n))
@@ -132,8 +132,7 @@ Partial Public Class Form10
     End Sub
 
     Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click 'Default
-        ' MsgBoxResult.Ok is 1.
-        If MsgBox("Do you wish to reset to defaults?", MsgBoxStyle.OkCancel) = 1 Then
+        If MsgBox("Do you wish to reset to defaults?", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
             CheckBox1.Checked = False
             CheckBox3.Checked = True
             CheckBox4.Checked = True
@@ -438,9 +437,9 @@ Partial Public Class Form10
             End If
 
             ' Update the GUI with the Teset Information
-            Form1.updateTestLog(mac, sn, product, revision, Convert.ToInt32(resp_int), mac_results(unit), flash_results(unit), test_results(unit), CInt(-1))
+            Form1.updateTestLog(mac, sn, product, revision, resp_int, mac_results(unit), flash_results(unit), test_results(unit), -1)
         Else
-            Form1.updateTestLog(mac, sn, product, revision, Convert.ToInt32(resp_int), mac_results(unit), flash_results(unit), test_results(unit), CInt(-1))
+            Form1.updateTestLog(mac, sn, product, revision, resp_int, mac_results(unit), flash_results(unit), test_results(unit), -1)
         End If
         printText(prompt)
 

@@ -84,9 +84,9 @@ Partial Public Class Form10
     Public WithEvents PrtDocument As New System.Drawing.Printing.PrintDocument
 
     ''' <summary>
-    ''' Option flags here read 0 as on (button green) and 1 as off (button gray), which is the
-    ''' convention every toggle handler below follows. macMode, pwrMode, pCore and sType are read in
-    ''' Load or by the browse buttons, so they must be set before the form is shown.
+    ''' Of these option flags, mac, test and flash read 0 as on (button green) and 1 as off
+    ''' (button gray), while fmfg reads 1 as on. macMode and pwrMode are read in Load, so they
+    ''' must be set before the form is shown.
     ''' </summary>
     Public macMode As Integer
     Public fmfg As Integer
