@@ -49,10 +49,10 @@ Partial Public Class Form1
         Dim certificatesize As Integer = 0
         Dim keysize As Integer = 0
         ' Base of the header table. The layout offsets are printed relative to it.
-        Dim rootCAaddr As Integer = &H10000
+        Dim headerbase As Integer = &H10000
         ' Holds the address read from &H10030, which is the base of the AWS root CA, certificate
         ' and key slots.
-        Dim zero As Long
+        Dim awsaddr As Long
 
         Dim readfile_fd As FileStream
         Dim readfile_len As Long
@@ -90,7 +90,7 @@ Partial Public Class Form1
                 ck1pageaddr = getaddr(bin, &H10014) - &H8000000
                 ck2pageaddr = getaddr(bin, &H10018) - &H8000000
                 mfgpage = getaddr(bin, &H1002C) - &H8000000
-                zero = getaddr(bin, &H10030) - &H8000000
+                awsaddr = getaddr(bin, &H10030) - &H8000000
                 iconpageaddr = getaddr(bin, &H10034) - &H8000000
                 ck1page = getaddr(bin, &H10038) - &H8000000
                 ck2page = getaddr(bin, &H10044) - &H8000000
@@ -125,13 +125,13 @@ Partial Public Class Form1
 
                 ' Offsets are shown relative to &H10000, e.g. an index of &H12000 prints as 2000.
                 ' The labels do not follow the variable names and are kept as shown.
-                printText("Header:    " & Hex((mfgpageaddr - rootCAaddr).ToString) & Chr(13) + Chr(10))
-                printText("Address:   " & Hex((ck1pageaddr - rootCAaddr).ToString) & Chr(13) + Chr(10))
-                printText("MFG:       " & Hex((ck2pageaddr - rootCAaddr).ToString) & Chr(13) + Chr(10))
-                printText("CK01:      " & Hex((mfgpage - rootCAaddr).ToString) & Chr(13) + Chr(10))
-                printText("RCK2:      " & Hex((zero - rootCAaddr).ToString) & Chr(13) + Chr(10))
-                printText("Images:    " & Hex((iconpageaddr - rootCAaddr).ToString) & Chr(13) + Chr(10))
-                printText("R01:       " & Hex((ck2page - rootCAaddr).ToString) & Chr(13) + Chr(10))
+                printText("Header:    " & Hex(mfgpageaddr - headerbase) & Chr(13) + Chr(10))
+                printText("Address:   " & Hex(ck1pageaddr - headerbase) & Chr(13) + Chr(10))
+                printText("MFG:       " & Hex(ck2pageaddr - headerbase) & Chr(13) + Chr(10))
+                printText("CK01:      " & Hex(mfgpage - headerbase) & Chr(13) + Chr(10))
+                printText("RCK2:      " & Hex(awsaddr - headerbase) & Chr(13) + Chr(10))
+                printText("Images:    " & Hex(iconpageaddr - headerbase) & Chr(13) + Chr(10))
+                printText("R01:       " & Hex(ck2page - headerbase) & Chr(13) + Chr(10))
                 printText(Chr(13) + Chr(10))
                 printText("R:         " & Hex(rootCAsize) & Chr(13) + Chr(10))
                 printText("C:         " & Hex(certificatesize) & Chr(13) + Chr(10))
@@ -139,7 +139,7 @@ Partial Public Class Form1
             End If
         Finally
             If Not readfile Is Nothing Then
-                CType(readfile, IDisposable).Dispose()
+                readfile.Dispose()
             End If
         End Try
 
@@ -180,11 +180,11 @@ Partial Public Class Form1
                     Array.Copy(filebytes_rootCA, 0, MFGinfo, 0, readfile_len)
                     ' The whole slot is written, rootCAsize bytes, so no byte of the slot keeps its
                     ' value from the image. Every slot below is written whole the same way.
-                    Array.Copy(MFGinfo, 0, bin, zero, rootCAsize)
+                    Array.Copy(MFGinfo, 0, bin, awsaddr, rootCAsize)
                 End If
             Finally
                 If Not readrootfile Is Nothing Then
-                    CType(readrootfile, IDisposable).Dispose()
+                    readrootfile.Dispose()
                 End If
             End Try
 
@@ -207,12 +207,12 @@ Partial Public Class Form1
                     readfile_fd.Close()
                     Array.Clear(CK01info, 0, certificatesize)
                     Array.Copy(filebytes_certificate, 0, CK01info, 0, readfile_len)
-                    ' The certificate follows the root CA directly, at zero + rootCAsize.
-                    Array.Copy(CK01info, 0, bin, zero + rootCAsize, certificatesize)
+                    ' The certificate follows the root CA directly, at awsaddr + rootCAsize.
+                    Array.Copy(CK01info, 0, bin, awsaddr + rootCAsize, certificatesize)
                 End If
             Finally
                 If Not readcertfile Is Nothing Then
-                    CType(readcertfile, IDisposable).Dispose()
+                    readcertfile.Dispose()
                 End If
             End Try
 
@@ -235,12 +235,12 @@ Partial Public Class Form1
                     readfile_fd.Close()
                     Array.Clear(CK02info, 0, keysize)
                     Array.Copy(filebytes_key, 0, CK02info, 0, readfile_len)
-                    ' The key follows the certificate, at zero + rootCAsize + certificatesize.
-                    Array.Copy(CK02info, 0, bin, zero + (rootCAsize + certificatesize), keysize)
+                    ' The key follows the certificate, at awsaddr + rootCAsize + certificatesize.
+                    Array.Copy(CK02info, 0, bin, awsaddr + (rootCAsize + certificatesize), keysize)
                 End If
             Finally
                 If Not readkeyfile Is Nothing Then
-                    CType(readkeyfile, IDisposable).Dispose()
+                    readkeyfile.Dispose()
                 End If
             End Try
         End If
@@ -279,7 +279,7 @@ Partial Public Class Form1
                 End If
             Finally
                 If Not readicofile Is Nothing Then
-                    CType(readicofile, IDisposable).Dispose()
+                    readicofile.Dispose()
                 End If
             End Try
             'ICI
@@ -312,7 +312,7 @@ Partial Public Class Form1
                 End If
             Finally
                 If Not readICIfile Is Nothing Then
-                    CType(readICIfile, IDisposable).Dispose()
+                    readICIfile.Dispose()
                 End If
             End Try
         End If
@@ -344,7 +344,7 @@ Partial Public Class Form1
                 End If
             Finally
                 If Not readRfile Is Nothing Then
-                    CType(readRfile, IDisposable).Dispose()
+                    readRfile.Dispose()
                 End If
             End Try
 
@@ -371,7 +371,7 @@ Partial Public Class Form1
                 End If
             Finally
                 If Not readDPCfile Is Nothing Then
-                    CType(readDPCfile, IDisposable).Dispose()
+                    readDPCfile.Dispose()
                 End If
             End Try
 
@@ -399,7 +399,7 @@ Partial Public Class Form1
                 End If
             Finally
                 If Not readDPKfile Is Nothing Then
-                    CType(readDPKfile, IDisposable).Dispose()
+                    readDPKfile.Dispose()
                 End If
             End Try
 
@@ -435,7 +435,7 @@ Partial Public Class Form1
                 End If
             Finally
                 If Not readMRfile Is Nothing Then
-                    CType(readMRfile, IDisposable).Dispose()
+                    readMRfile.Dispose()
                 End If
             End Try
 
@@ -462,7 +462,7 @@ Partial Public Class Form1
                 End If
             Finally
                 If Not readMRCfile Is Nothing Then
-                    CType(readMRCfile, IDisposable).Dispose()
+                    readMRCfile.Dispose()
                 End If
             End Try
 
@@ -493,7 +493,7 @@ Partial Public Class Form1
                 End If
             Finally
                 If Not readMRKfile Is Nothing Then
-                    CType(readMRKfile, IDisposable).Dispose()
+                    readMRKfile.Dispose()
                 End If
             End Try
 
@@ -530,7 +530,7 @@ Partial Public Class Form1
                 End If
             Finally
                 If Not openStringsfile Is Nothing Then
-                    CType(openStringsfile, IDisposable).Dispose()
+                    openStringsfile.Dispose()
                 End If
             End Try
 

@@ -365,7 +365,7 @@ Partial Public Class Form1
 
             ReDim bytes(My.Forms.Form1.webRcvBufSize - 1)
 
-            'sends the command and waits for a response
+            'waits for the browser's request
 
             rcv = My.Forms.Form1.receiveSocket(mySocket, bytes, bytes.Length, SocketFlags.None)
 
@@ -456,9 +456,9 @@ Partial Public Class Form1
             End If
 
 
-            ' 2. extract the requested file from sBuffer
+            ' 2. extract the requested file from sRequest
             i = sRequest.LastIndexOf("/") + 1
-            ' remove the filename from the path
+            ' the file name is what follows the last /
             sRequestedFile = sRequest.Substring(i)
 
             ' 3. extract requested file's path and

@@ -42,8 +42,4 @@ Namespace Global.System.Management
 
     End Class
 
-    Public Class ManagementException
-        Inherits Exception
-    End Class
-
 End Namespace

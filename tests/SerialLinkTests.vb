@@ -46,7 +46,7 @@ Public Class SerialLinkTests
                                End If
                                d.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = If(clicks = 0, IO.Path.GetDirectoryName(path), path)
                                clicks += 1
-                               CType(d.AcceptButton, Button).PerformClick()
+                               d.AcceptButton.PerformClick()
                            End Sub
         t.Start()
     End Sub
